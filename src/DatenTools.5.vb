@@ -616,6 +616,11 @@ Partial Module DatenTools
         datei.Close()
         datei = Nothing
         stream = Nothing
+        ' DB_Provider=0 gives Jet 4.0, anything else ACE 12.0. Parts 3 and 4 make the JRO compaction strings.
+        G_DB_PROVIDER1 = "Provider=Microsoft." & IIf(Trim(str_ACE_JET) = "0", "Jet.OLEDB.4.0", "ACE.OLEDB.12.0") & ";Data Source="
+        G_DB_PROVIDER2 = ";Jet OLEDB:Database Password="
+        G_DB_PROVIDER3 = G_DB_PROVIDER1
+        G_DB_PROVIDER4 = ";Jet OLEDB:Engine Type=5" & G_DB_PROVIDER2
     End Sub
 
 

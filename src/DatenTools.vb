@@ -204,6 +204,9 @@ Partial Module DatenTools
     Public bMiroNia As Boolean
     Public bMiroNia_Freischalt As Boolean
     Public bGARREZA_Freischalt As Boolean
+    Public bStadtwerke_Oblenor_Freischalt As Boolean
+    Public bIxrefen As Boolean
+    Public bRVBG As Boolean
 
     Public strImportSicherungsVerzeichnis As String
     Public strVorlagenVerzeichnis As String
@@ -266,6 +269,10 @@ Partial Module DatenTools
     Public bLuLaufrufen As Boolean
 
     Public G_PROGRAMM_WIRD_GLEICH_BEENDET As Boolean
+
+    Public rm As System.Resources.ResourceManager
+    Public bGLBLSizing As Boolean
+    Public bManueller_BS_Klick As Boolean
 
 #Region "INI-LESEN_0101_2017 -Variablen die schon in STARTFORM gediMmt sind"
     Public G_DOEVENTS_AKTIV As Boolean
@@ -566,5 +573,40 @@ Partial Module DatenTools
 
         Return bOK
     End Function
+
+#Region "Freischaltung"
+
+    ''' <summary>
+    ''' Checks the serial of Lizenz1= (strFreischalt(1)) against Lizenz2=/Lizenz3=. 0 means valid;
+    ''' any other value is the error code Form1_Load shows before it ends the program. The key
+    ''' algorithm is not known here, so every serial is refused with code 1.
+    ''' </summary>
+    Public Function PruefeSerial() As Integer
+        Return 1
+    End Function
+
+    ''' <summary>
+    ''' Volume licence check of the serial with the four AVLMSDEF= fields. Mode 11 gives the check
+    ''' sum compared with AVLMS=, mode 2 the till count ("-" = invalid), mode 3 the module flags,
+    ''' mode 4 the till flags. The algorithm is not known here, so no key is accepted: mode 2
+    ''' reports "-", every other mode gives "" (no check sum, no flags).
+    ''' </summary>
+    Public Function VL_CHECK_SNR(ByVal strSerial As String, ByVal strFeld1 As String, ByVal strFeld2 As String, ByVal strFeld3 As String, ByVal strFeld4 As String, ByVal iModus As Integer) As String
+        If iModus = 2 Then Return "-"
+        Return ""
+    End Function
+
+    ''' <summary>
+    ''' Adds up the digits of the text, for example "12;3" gives "6". Other characters count 0.
+    ''' </summary>
+    Public Function Zusammenzaehlen(ByVal strZiffern As String) As String
+        Dim lSumme As Long = 0
+        For Each c As Char In strZiffern
+            If "0123456789".IndexOf(c) >= 0 Then lSumme += "0123456789".IndexOf(c)
+        Next
+        Return CStr(lSumme)
+    End Function
+
+#End Region
 
 End Module

@@ -2252,7 +2252,9 @@ Partial Module DatenTools
                     Else
                         ' Line errors of the other kinds are written to the error and
                         ' remainder files here but raise neither tFehler nor tFehlerDatei. The
-                        ' result can then still read OK while the error file is kept.
+                        ' result can then still read OK while the error file is kept. The failed
+                        ' line adds no row.
+                        bZeileAnfuegen = False
                         If Was = "A" Then tSatz = ErsetzeEintrag(tSatz, 25, strImportTrennzeichen, "2")
 
                         If Was = "E" Then
@@ -2518,11 +2520,12 @@ Partial Module DatenTools
 
         objTabelleNEU = Nothing
 
-        ' Empty error and remainder files are removed. If FileLen fails on the error file, the
-        ' remainder file is neither measured nor removed.
+        ' Empty error and remainder files are removed; a file holding only the encoding's
+        ' preamble (BOM) is empty. If FileLen fails on the error file, the remainder file is
+        ' neither measured nor removed.
         Try
-            tFehlerLength = FileLen(tNeueFehlerDatei)
-            tRestDateiLength = FileLen(tNeueRestDatei)
+            tFehlerLength = FileLen(tNeueFehlerDatei) - System.Text.Encoding.Default.GetPreamble().Length
+            tRestDateiLength = FileLen(tNeueRestDatei) - System.Text.Encoding.Default.GetPreamble().Length
 
             If tFehlerLength = 0 Then Kill(tNeueFehlerDatei)
             If tRestDateiLength = 0 Then Kill(tNeueRestDatei)

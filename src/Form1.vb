@@ -11,7 +11,7 @@ Partial Public Class Form1
     '#######################################################################################################################
 
     'Start Button
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' Builds one sales query from the grouping combos (1, 2, 3, 8, 9, 10), the optional
         ' cross-tab combo (4) and the filter boxes, then loads it into DGrid1 and writes totals
         ' into the footer. Each combo's SelectedIndex + 1 is a row of Auswahl. Column 1 of that

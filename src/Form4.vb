@@ -33,7 +33,7 @@ Partial Public Class Form4
         Me.ResumeLayout()
     End Sub
 
-    Private Sub Form4_SizeChanged(sender As Object, e As EventArgs)
+    Private Sub Form4_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
         FormSizing(Me)
     End Sub
 
@@ -61,7 +61,7 @@ Partial Public Class Form4
             TextBox34.Focus()
         End If
     End Sub
-    Private Sub TextBox21_TextChanged(sender As Object, e As EventArgs)
+    Private Sub TextBox21_TextChanged(sender As Object, e As EventArgs) Handles TextBox21.TextChanged
 
     End Sub
     'Datenbank prüfen
@@ -109,7 +109,7 @@ Partial Public Class Form4
         End If
     End Sub
 
-    Private Sub TextBox36_LostFocus(sender As Object, e As EventArgs)
+    Private Sub TextBox36_LostFocus(sender As Object, e As EventArgs) Handles TextBox36.LostFocus
         If Not Ischnull(TextBox36.Text) Then
             ' The entry must have the form HH:MM, with exactly five characters, digits in places
             ' 1–2 and 4–5, and a colon in place 3. For example "08:30" passes and "8:30" fails.
@@ -173,7 +173,7 @@ Partial Public Class Form4
     End Sub
 
 
-    Private Sub Label21_Click(sender As Object, e As EventArgs)
+    Private Sub Label21_Click(sender As Object, e As EventArgs) Handles Label21.Click
 
     End Sub
 
@@ -187,7 +187,7 @@ Partial Public Class Form4
 
     End Sub
 
-    Private Sub Button4_Click_1(sender As Object, e As EventArgs)
+    Private Sub Button4_Click_1(sender As Object, e As EventArgs) Handles Button4.Click
 
         Button4_Click(sender, e)
 
@@ -229,37 +229,37 @@ Partial Public Class Form4
 
     End Sub
 
-    Private Sub Button9_Click_1(sender As Object, e As EventArgs)
+    Private Sub Button9_Click_1(sender As Object, e As EventArgs) Handles Button9.Click
 
         Button9_Click(sender, e)
 
     End Sub
 
-    Private Sub Button8_Click_1(sender As Object, e As EventArgs)
+    Private Sub Button8_Click_1(sender As Object, e As EventArgs) Handles Button8.Click
 
         Button8_Click(sender, e)
 
     End Sub
 
-    Private Sub Button10_Click_1(sender As Object, e As EventArgs)
+    Private Sub Button10_Click_1(sender As Object, e As EventArgs) Handles Button10.Click
 
         Button10_Click(sender, e)
 
     End Sub
 
-    Private Sub Button11_Click_1(sender As Object, e As EventArgs)
+    Private Sub Button11_Click_1(sender As Object, e As EventArgs) Handles Button11.Click
 
         Button11_Click(sender, e)
 
     End Sub
 
-    Private Sub Button14_Click_1(sender As Object, e As EventArgs)
+    Private Sub Button14_Click_1(sender As Object, e As EventArgs) Handles Button14.Click
 
         Button14_Click(sender, e)
 
     End Sub
 
-    Private Sub Button13_Click_1(sender As Object, e As EventArgs)
+    Private Sub Button13_Click_1(sender As Object, e As EventArgs) Handles Button13.Click
 
         Button13_Click(sender, e)
 
@@ -283,7 +283,7 @@ Partial Public Class Form4
 
     End Sub
 
-    Private Sub TextBox21_DoubleClick1(sender As Object, e As EventArgs)
+    Private Sub TextBox21_DoubleClick1(sender As Object, e As EventArgs) Handles TextBox21.DoubleClick
 
         TextBox21_DoubleClick(sender, e)
 
@@ -299,7 +299,7 @@ Partial Public Class Form4
         Process.Start("notepad.exe", strSicherungsPfad & "\Protokol\AktuellerTimerImport.log")
     End Sub
 
-    Private Sub TabControl1_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub TabControl1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles TabControl1.SelectedIndexChanged
         ' Each tab index must match the order of the tab pages. Tabs above index 4 get no focus
         ' change.
         If TabControl1.SelectedIndex = 0 Then
@@ -362,7 +362,7 @@ Partial Public Class Form4
 
     End Sub
 
-    Private Sub Button29_Click(sender As Object, e As EventArgs)
+    Private Sub Button29_Click(sender As Object, e As EventArgs) Handles Button29.Click
         'Datei aussuchen
         OpenFileDialog1.Filter = strGlobalText(4, 112)
         OpenFileDialog1.CheckFileExists = False
@@ -376,43 +376,43 @@ Partial Public Class Form4
 
     End Sub
 
-    Private Sub Button30_Click(sender As Object, e As EventArgs)
+    Private Sub Button30_Click(sender As Object, e As EventArgs) Handles Button30.Click
         ' The combo box text is appended to the file name. When it is empty the name is
         ' BS_UmsetzungsTabelle_A.txt.
         Process.Start("notepad.exe", strDataPfad & "BS_UmsetzungsTabelle_A" & ComboBox12.Text & ".txt")
     End Sub
 
-    Private Sub Button31_Click(sender As Object, e As EventArgs)
+    Private Sub Button31_Click(sender As Object, e As EventArgs) Handles Button31.Click
         Process.Start("notepad.exe", strDataPfad & "BS_UmsetzungsTabelle_B" & ComboBox12.Text & ".txt")
     End Sub
 
-    Private Sub ZurueckToolStripMenuItem1_Click(sender As Object, e As EventArgs)
+    Private Sub ZurueckToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ZurückToolStripMenuItem1.Click
 
         Button2_Click(sender, e)
 
     End Sub
 
-    Private Sub SpeichernToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub SpeichernToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SpeichernToolStripMenuItem.Click
 
         Button1_Click(sender, e)
     End Sub
 
-    Private Sub HilfeToolStripMenuItem1_Click(sender As Object, e As EventArgs)
+    Private Sub HilfeToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles HilfeToolStripMenuItem1.Click
 
         ' Opens the help topic "Konfiguration".
         HilfeAnzeigen(Me, "Konfiguration", 1)
 
     End Sub
 
-    Private Sub TextBox4_TextChanged(sender As Object, e As EventArgs)
+    Private Sub TextBox4_TextChanged(sender As Object, e As EventArgs) Handles TextBox4.TextChanged
 
     End Sub
 
-    Private Sub TextBox23_TextChanged(sender As Object, e As EventArgs)
+    Private Sub TextBox23_TextChanged(sender As Object, e As EventArgs) Handles TextBox23.TextChanged
 
     End Sub
 
-    Private Sub TabPage1_Click(sender As Object, e As EventArgs)
+    Private Sub TabPage1_Click(sender As Object, e As EventArgs) Handles TabPage1.Click
 
     End Sub
 
@@ -428,43 +428,43 @@ Partial Public Class Form4
 
     End Sub
 
-    Private Sub ComboBox2_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ComboBox2_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox2.SelectedIndexChanged
 
     End Sub
 
-    Private Sub Label7_Click(sender As Object, e As EventArgs)
+    Private Sub Label7_Click(sender As Object, e As EventArgs) Handles Label7.Click
 
     End Sub
 
-    Private Sub TextBox33_TextChanged(sender As Object, e As EventArgs)
+    Private Sub TextBox33_TextChanged(sender As Object, e As EventArgs) Handles TextBox33.TextChanged
 
     End Sub
 
-    Private Sub TextBox1_TextChanged(sender As Object, e As EventArgs)
+    Private Sub TextBox1_TextChanged(sender As Object, e As EventArgs) Handles TextBox1.TextChanged
 
     End Sub
 
-    Private Sub Label1_Click(sender As Object, e As EventArgs)
+    Private Sub Label1_Click(sender As Object, e As EventArgs) Handles Label1.Click
 
     End Sub
 
-    Private Sub TextBox25_TextChanged(sender As Object, e As EventArgs)
+    Private Sub TextBox25_TextChanged(sender As Object, e As EventArgs) Handles TextBox25.TextChanged
 
     End Sub
 
-    Private Sub Label23_Click(sender As Object, e As EventArgs)
+    Private Sub Label23_Click(sender As Object, e As EventArgs) Handles Label23.Click
 
     End Sub
 
-    Private Sub TextBox24_TextChanged(sender As Object, e As EventArgs)
+    Private Sub TextBox24_TextChanged(sender As Object, e As EventArgs) Handles TextBox24.TextChanged
 
     End Sub
 
-    Private Sub TextBox22_TextChanged(sender As Object, e As EventArgs)
+    Private Sub TextBox22_TextChanged(sender As Object, e As EventArgs) Handles TextBox22.TextChanged
 
     End Sub
 
-    Private Sub Label22_Click_1(sender As Object, e As EventArgs)
+    Private Sub Label22_Click_1(sender As Object, e As EventArgs) Handles Label22.Click
 
     End Sub
 
@@ -532,19 +532,19 @@ Partial Public Class Form4
 
     End Sub
 
-    Private Sub Label53_Click(sender As Object, e As EventArgs)
+    Private Sub Label53_Click(sender As Object, e As EventArgs) Handles Label53.Click
 
     End Sub
 
-    Private Sub TextBox12_TextChanged(sender As Object, e As EventArgs)
+    Private Sub TextBox12_TextChanged(sender As Object, e As EventArgs) Handles TextBox12.TextChanged
 
     End Sub
 
-    Private Sub txt_AnzahlKonfigDateien_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txt_AnzahlKonfigDateien_TextChanged(sender As Object, e As EventArgs) Handles txt_AnzahlKonfigDateien.TextChanged
 
     End Sub
 
-    Private Sub txt_AnzahlKonfigDateien_LostFocus(sender As Object, e As EventArgs)
+    Private Sub txt_AnzahlKonfigDateien_LostFocus(sender As Object, e As EventArgs) Handles txt_AnzahlKonfigDateien.LostFocus
         ' The flag starts as the error state and is cleared only when the entry is a number from 3
         ' to 99.
         Dim nurNummern As Boolean = True
@@ -568,4 +568,229 @@ Partial Public Class Form4
             txt_AnzahlKonfigDateien.Focus()
         End If
     End Sub
+    Private Sub Form4_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        ' Jedes Feld zeigt den Wert, den INILesen aus ZAM.ini gelesen hat (ohne ZAM.ini die
+        ' Vorgaben von INILesen).
+        TextBox10.Text = strFreischalt(1)
+        TextBox11.Text = strFreischalt(2)
+        TextBox12.Text = strFreischalt(3)
+        TextBox27.Text = strBenutzerTyp
+        TextBox33.Text = strHauptServer
+        TextBox1.Text = strHauptDatabase
+        ComboBox2.Items.Clear()
+        ComboBox2.Items.AddRange(New Object() {"0", "1"})
+        ComboBox2.Text = strDBTyp
+        TextBox35.Text = str_Aktuell_verwendete_Culture
+        TextBox64.Text = G_strArbeitsplatz
+        txt_AnzahlKonfigDateien.Text = CStr(G_i_Anzahl_KonfigDateien)
+        chkNettoJournalwerte.Checked = G_NETTOZAHLEN_IM_JOURNAL
+        TextBox9.Text = CStr(iSicher)
+        TextBox26.Text = strDBSicherungsPfad
+        CheckBox5.Checked = bSicherungenNICHTLoeschen
+        TextBox39.Text = strImportSicherungsVerzeichnis
+        TextBox60.Text = strVorlagenVerzeichnis
+
+        TextBox2.Text = strImportPfad
+        TextBox3.Text = strImportFilter
+        TextBox5.Text = strABExport
+        TextBox4.Text = strBestandsFilter
+        TextBox6.Text = strBestExport
+        TextBox16.Text = strBUFilter
+        TextBox14.Text = strBUExport
+        TextBox15.Text = strKBFilter
+        TextBox13.Text = strKBExport
+        TextBox18.Text = strBSFilter
+        TextBox17.Text = strBSExport
+        TextBox20.Text = strWEFilter
+        TextBox19.Text = strWEExport
+        TextBox63.Text = strJABFilter
+        TextBox62.Text = strINVFilter
+        TextBox61.Text = strBDatenExport
+        ' INILesen macht aus "TAB" ein Tabulatorzeichen; das Feld zeigt wieder "TAB".
+        TextBox29.Text = IIf(strImportTrennzeichen = vbTab, "TAB", strImportTrennzeichen)
+        TextBox28.Text = IIf(strExportTrennzeichen = vbTab, "TAB", strExportTrennzeichen)
+        CheckBox3.Checked = (strVarExport = "1")
+        CheckBoxSAPJAHR.Checked = (strNurSAPDatenausVorjahr = "1")
+
+        TextBox36.Text = G_strIMPORTTIMER
+        TextBox37.Text = G_strIETVorsicherung
+        TextBox38.Text = G_strIETNachsicherung
+        CheckBox7.Checked = (strExitnachImport = "1")
+        CheckBox8.Checked = (strImportKontrollDatei = "1")
+
+        ComboBox1.Items.Clear()
+        ComboBox1.Items.AddRange(New Object() {"0", "1", "2"})
+        ComboBox1.Text = strGrafikTyp
+        ComboBox5.Items.Clear()
+        ComboBox5.Items.AddRange(New Object() {"0", "1", "2"})
+        ComboBox5.Text = strWGInfos
+        CheckBox4.Checked = (strBesucherAnzeige = "1")
+    End Sub
+
+    'Speichern
+    Private Sub Button1_Click(sender As Object, e As EventArgs)
+        Dim zeilen As New List(Of String)
+        Dim strServer As String = TextBox33.Text
+
+        ' ZAM.ini wird gelesen, nur die Zeilen der Schlüssel dieses Dialogs werden ersetzt
+        ' (fehlende angehängt). Alle anderen Zeilen, z.B. die Lizenzprüfsummen AVLMS…, bleiben.
+        If System.IO.File.Exists(strDataPfad & "ZAM.ini") Then
+            zeilen.AddRange(System.IO.File.ReadAllLines(strDataPfad & "ZAM.ini", System.Text.Encoding.Default))
+        End If
+        INIEintrag(zeilen, "Lizenz1", TextBox10.Text)
+        INIEintrag(zeilen, "Lizenz2", TextBox11.Text)
+        INIEintrag(zeilen, "Lizenz3", TextBox12.Text)
+        INIEintrag(zeilen, "BenutzerTyp", TextBox27.Text)
+        ' DBTyp= muss vor Datenbank= stehen, INILesen zerlegt den Namen nach dem schon gelesenen
+        ' Typ. Server und Name werden mit "\" verbunden, an dem INILesen sie wieder trennt.
+        INIEintrag(zeilen, "DBTyp", ComboBox2.Text)
+        If Len(Trim(strServer)) > 0 And Strings.Right(strServer, 1) <> "\" And Strings.Right(strServer, 1) <> "/" Then strServer = strServer & "\"
+        INIEintrag(zeilen, "Datenbank", strServer & TextBox1.Text)
+        INIEintrag(zeilen, "Server", TextBox33.Text, False)
+        INIEintrag(zeilen, "Database", TextBox1.Text, False)
+        INIEintrag(zeilen, "regionaleEinstellung", TextBox35.Text)
+        INIEintrag(zeilen, "Arbeitsplatz", TextBox64.Text)
+        INIEintrag(zeilen, "AnzahlKonfigDateien", txt_AnzahlKonfigDateien.Text)
+        INIEintrag(zeilen, "NettoUmsatzimJournal", IIf(chkNettoJournalwerte.Checked, "1", "0"))
+        INIEintrag(zeilen, "Sicherungsintervall", TextBox9.Text)
+        INIEintrag(zeilen, "DBSicherungsPfad", TextBox26.Text)
+        INIEintrag(zeilen, "SicherungenNICHTLoeschen", IIf(CheckBox5.Checked, "1", "0"))
+        INIEintrag(zeilen, "ImportSicherungsVerzeichnis", TextBox39.Text)
+        INIEintrag(zeilen, "VorlagenVerzeichnis", TextBox60.Text)
+
+        INIEintrag(zeilen, "ImportPfad", TextBox2.Text)
+        INIEintrag(zeilen, "ImportFilter", TextBox3.Text)
+        INIEintrag(zeilen, "AuswertungsExport", TextBox5.Text)
+        INIEintrag(zeilen, "BestandsFilter", TextBox4.Text)
+        INIEintrag(zeilen, "BestandsExport", TextBox6.Text)
+        INIEintrag(zeilen, "BuchungsFilter", TextBox16.Text)
+        INIEintrag(zeilen, "BuchungsExport", TextBox14.Text)
+        INIEintrag(zeilen, "KassenbuchFilter", TextBox15.Text)
+        INIEintrag(zeilen, "KassenbuchExport", TextBox13.Text)
+        INIEintrag(zeilen, "BestellFilter", TextBox18.Text)
+        INIEintrag(zeilen, "BestellExport", TextBox17.Text)
+        INIEintrag(zeilen, "WEWAFilter", TextBox20.Text)
+        INIEintrag(zeilen, "WEWAExport", TextBox19.Text)
+        INIEintrag(zeilen, "JabFilter", TextBox63.Text)
+        INIEintrag(zeilen, "InvFilter", TextBox62.Text)
+        INIEintrag(zeilen, "BestandsdatenExport", TextBox61.Text)
+        INIEintrag(zeilen, "Importtrennzeichen", TextBox29.Text)
+        INIEintrag(zeilen, "Exporttrennzeichen", TextBox28.Text)
+        INIEintrag(zeilen, "ExportNamenVariabel", IIf(CheckBox3.Checked, "1", "0"))
+        INIEintrag(zeilen, "SAPVorjahresExport", IIf(CheckBoxSAPJAHR.Checked, "1", "0"))
+
+        INIEintrag(zeilen, "IETimer", TextBox36.Text)
+        INIEintrag(zeilen, "IETVorsicherung", TextBox37.Text)
+        INIEintrag(zeilen, "IETNachsicherung", TextBox38.Text)
+        INIEintrag(zeilen, "IETExitnachImport", IIf(CheckBox7.Checked, "1", "0"))
+        INIEintrag(zeilen, "IETImportKontrollDatei", IIf(CheckBox8.Checked, "1", "0"))
+
+        INIEintrag(zeilen, "GrafikTyp", ComboBox1.Text)
+        INIEintrag(zeilen, "WGInfos", ComboBox5.Text)
+        INIEintrag(zeilen, "BesucherAnzeige", IIf(CheckBox4.Checked, "1", "0"))
+
+        ' GetBytes schreibt kein Byte-Order-Mark vor die erste Zeile.
+        System.IO.File.WriteAllBytes(strDataPfad & "ZAM.ini", System.Text.Encoding.Default.GetBytes(String.Join(Environment.NewLine, zeilen) & Environment.NewLine))
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Setzt in jeder Zeile "Schlüssel=…" (Groß-/Kleinschreibung egal) den neuen Wert. Fehlt der
+    ''' Schlüssel, wird "Schlüssel=Wert" angehängt, außer bei anhaengen = False.
+    ''' </summary>
+    Private Sub INIEintrag(zeilen As List(Of String), schluessel As String, wert As String, Optional anhaengen As Boolean = True)
+        Dim gefunden As Boolean = False
+        For i As Integer = 0 To zeilen.Count - 1
+            If InStr(zeilen(i), "=") > 0 AndAlso Trim(Strings.Left(zeilen(i), InStr(zeilen(i), "=") - 1)) = schluessel Then
+                zeilen(i) = Strings.Left(zeilen(i), InStr(zeilen(i), "=")) & wert
+                gefunden = True
+            End If
+        Next
+        If Not gefunden And anhaengen Then zeilen.Add(schluessel & "=" & wert)
+    End Sub
+
+    'Zurück ohne Speichern
+    Private Sub Button2_Click(sender As Object, e As EventArgs)
+        Me.Close()
+    End Sub
+
+    'neue Filiale anlegen
+    Private Sub Button3_Click(sender As Object, e As EventArgs)
+        C1ConfGrid.Rows.Count = C1ConfGrid.Rows.Count + 1
+        C1ConfGrid.Focus()
+    End Sub
+
+    'Datenbank aussuchen: Ordner nach TextBox33, Dateiname nach TextBox1
+    Private Sub Button4_Click(sender As Object, e As EventArgs)
+        Dim datei As String = DateiWaehlen(IIf(MSDE, strGlobalText(4, 71), strGlobalText(4, 70)), strGlobalText(4, 72))
+        Dim vorl As Integer = Math.Max(datei.LastIndexOf("\"), datei.LastIndexOf("/"))
+        If Len(datei) > 0 Then
+            TextBox33.Text = Mid(datei, 1, Math.Max(vorl, 0))
+            TextBox1.Text = Mid(datei, vorl + 2)
+        End If
+    End Sub
+
+    'ImportPfad aussuchen
+    Private Sub Button5_Click(sender As Object, e As EventArgs)
+        Dim ordner As String = OrdnerWaehlen(Label2.Text)
+        If Len(ordner) > 0 Then TextBox2.Text = ordner
+    End Sub
+
+    'Exportdateien aussuchen
+    Private Sub Button6_Click(sender As Object, e As EventArgs)
+        ExportDateiWaehlen(TextBox5)
+    End Sub
+
+    Private Sub Button7_Click(sender As Object, e As EventArgs)
+        ExportDateiWaehlen(TextBox6)
+    End Sub
+
+    Private Sub Button8_Click(sender As Object, e As EventArgs)
+        ExportDateiWaehlen(TextBox13)
+    End Sub
+
+    Private Sub Button9_Click(sender As Object, e As EventArgs)
+        ExportDateiWaehlen(TextBox14)
+    End Sub
+
+    Private Sub Button10_Click(sender As Object, e As EventArgs)
+        ExportDateiWaehlen(TextBox17)
+    End Sub
+
+    Private Sub Button11_Click(sender As Object, e As EventArgs)
+        ExportDateiWaehlen(TextBox19)
+    End Sub
+
+    'Datei der Datenbanksicherung aussuchen
+    Private Sub Button12_Click(sender As Object, e As EventArgs)
+        Dim datei As String = DateiWaehlen(IIf(MSDE, strGlobalText(4, 71), strGlobalText(4, 70)), strGlobalText(4, 72))
+        If Len(datei) > 0 Then TextBox26.Text = datei
+    End Sub
+
+    Private Sub ExportDateiWaehlen(ziel As TextBox)
+        Dim datei As String = DateiWaehlen(strGlobalText(4, 112), strGlobalText(4, 113))
+        If Len(datei) > 0 Then ziel.Text = datei
+    End Sub
+
+    ' Dateiauswahl wie in Button15/Button29; "" wenn abgebrochen wird.
+    Private Function DateiWaehlen(filter As String, titel As String) As String
+        DateiWaehlen = ""
+        OpenFileDialog1.Filter = filter
+        OpenFileDialog1.CheckFileExists = False
+        OpenFileDialog1.Multiselect = False
+        OpenFileDialog1.Title = titel
+        If OpenFileDialog1.ShowDialog() = DialogResult.OK Then DateiWaehlen = OpenFileDialog1.FileName
+        OpenFileDialog1.FileName = ""
+    End Function
+
+    ' Ordnerauswahl wie in Button20: der Ordner der gewählten Datei, ohne "\" oder "/" am Ende.
+    Private Function OrdnerWaehlen(titel As String) As String
+        Dim datei As String
+        Dim vorl As Integer
+        OpenFileDialog1.FileName = strGlobalText(4, 36)
+        datei = DateiWaehlen(strGlobalText(4, 35), titel)
+        vorl = Math.Max(datei.LastIndexOf("\"), datei.LastIndexOf("/"))
+        OrdnerWaehlen = ""
+        If vorl > 0 Then OrdnerWaehlen = Mid(datei, 1, vorl)
+    End Function
 End Class

@@ -1,0 +1,93 @@
+-- ZAMDB.mdb: the program's database, built by the build with sqlite3 (the OleDb stand-in in
+-- stubs/OleDb serves it through SQLite). Tables, columns and keys as the code reads and writes them.
+-- T = TEXT COLLATE NOCASE (Jet compares text without case), INT, DOUBLE, DATETIME (ISO text), BOOLEAN.
+
+CREATE TABLE Abverk (
+  BonNr TEXT COLLATE NOCASE PRIMARY KEY, Filiale TEXT COLLATE NOCASE, Kasse INT, Mitarbeiter TEXT COLLATE NOCASE,
+  Datum DATETIME, Uhrzeit DATETIME, ArtNr TEXT COLLATE NOCASE, ArtBez TEXT COLLATE NOCASE,
+  Menge DOUBLE, Einzelpreis DOUBLE, Nachlass DOUBLE, Gesamtpreis DOUBLE, Zahlart TEXT COLLATE NOCASE,
+  Warengruppe TEXT COLLATE NOCASE, Steuer DOUBLE, Kunde TEXT COLLATE NOCASE,
+  frei1 TEXT COLLATE NOCASE, frei2 TEXT COLLATE NOCASE, frei3 TEXT COLLATE NOCASE, EKPreis DOUBLE, DEKPreis DOUBLE,
+  KassenInfo TEXT COLLATE NOCASE, Lieferant TEXT COLLATE NOCASE, Lagerort TEXT COLLATE NOCASE, Debitor TEXT COLLATE NOCASE,
+  Faktor TEXT COLLATE NOCASE, Stueckzahl DOUBLE, WGElement TEXT COLLATE NOCASE, Filialverkauf BOOLEAN DEFAULT 0,
+  Filialbezeichnung TEXT COLLATE NOCASE, WGBereich TEXT COLLATE NOCASE, WGInfo TEXT COLLATE NOCASE,
+  Vorgangsnummer TEXT COLLATE NOCASE, Gegenkontokasse TEXT COLLATE NOCASE,
+  Kategorie1_kurz TEXT COLLATE NOCASE, Kategorie2_kurz TEXT COLLATE NOCASE, HKategorie_kurz TEXT COLLATE NOCASE,
+  Kategorie1_lang TEXT COLLATE NOCASE, Kategorie2_lang TEXT COLLATE NOCASE, HKategorie_lang TEXT COLLATE NOCASE,
+  Export INT, Exportzeit DATETIME, Exportdatum DATETIME, Kopie INT, Kopiezeit DATETIME, Kopiedatum DATETIME,
+  LSTyp TEXT COLLATE NOCASE, ZAAufteilung1 DOUBLE, ZAAufteilung2 DOUBLE, ZAAufteilung3 DOUBLE,
+  KassenInfoFrage TEXT COLLATE NOCASE, KassenInfoFrage2 TEXT COLLATE NOCASE, KassenInfo2 TEXT COLLATE NOCASE,
+  KassenInfoFrage3 TEXT COLLATE NOCASE, KassenInfo3 TEXT COLLATE NOCASE, KassenInfoFrage4 TEXT COLLATE NOCASE,
+  KassenInfo4 TEXT COLLATE NOCASE, gewerbe BOOLEAN DEFAULT 0,
+  Kundennachname TEXT COLLATE NOCASE, Kundenvorname TEXT COLLATE NOCASE, Kundenbereich TEXT COLLATE NOCASE);
+
+CREATE TABLE Bestand (
+  ArtNr TEXT COLLATE NOCASE, Filiale TEXT COLLATE NOCASE, Kasse INT, Bezeichnung TEXT COLLATE NOCASE,
+  Warengruppe TEXT COLLATE NOCASE, Lieferant TEXT COLLATE NOCASE, aktBestand DOUBLE, bestBestand DOUBLE,
+  EK DOUBLE, DEK DOUBLE, Lagerwert DOUBLE, DLagerwert DOUBLE, Datum DATETIME, Filialbezeichnung TEXT COLLATE NOCASE,
+  inaktiv TEXT COLLATE NOCASE, bestellbar TEXT COLLATE NOCASE,
+  PRIMARY KEY (ArtNr, Filiale));
+
+CREATE TABLE Kassenbuecher (
+  Filiale TEXT COLLATE NOCASE, Kasse INT, Monat INT, Jahr INT, Datum DATETIME, Buchungstext TEXT COLLATE NOCASE,
+  Belegnummer TEXT COLLATE NOCASE, Sollkonto TEXT COLLATE NOCASE, Habenkonto TEXT COLLATE NOCASE,
+  Einnahmen DOUBLE, Ausgaben DOUBLE, Steuersatz DOUBLE, MWVorsteuer DOUBLE, Bemerkung TEXT COLLATE NOCASE,
+  Mahnbereich TEXT COLLATE NOCASE, Kundennummer TEXT COLLATE NOCASE, Manuskriptnummer TEXT COLLATE NOCASE,
+  Geschaeftsvorfall TEXT COLLATE NOCASE, Lagerort TEXT COLLATE NOCASE, Bezeichnung TEXT COLLATE NOCASE,
+  Filialbezeichnung TEXT COLLATE NOCASE, DummyMarker BOOLEAN DEFAULT 0, AuswertungsDatum DATETIME,
+  AuswertungsZeit DATETIME, IdentPKey INT PRIMARY KEY, Export INT, Endbestand DOUBLE);
+
+CREATE TABLE Kassenbuecher_Del (
+  Filiale TEXT COLLATE NOCASE, Kasse INT, Monat INT, Jahr INT, Datum DATETIME, Buchungstext TEXT COLLATE NOCASE,
+  Belegnummer TEXT COLLATE NOCASE, Sollkonto TEXT COLLATE NOCASE, Habenkonto TEXT COLLATE NOCASE,
+  Einnahmen DOUBLE, Ausgaben DOUBLE, Steuersatz DOUBLE, MWVorsteuer DOUBLE, Bemerkung TEXT COLLATE NOCASE,
+  Mahnbereich TEXT COLLATE NOCASE, Kundennummer TEXT COLLATE NOCASE, Manuskriptnummer TEXT COLLATE NOCASE,
+  Geschaeftsvorfall TEXT COLLATE NOCASE, Lagerort TEXT COLLATE NOCASE, Bezeichnung TEXT COLLATE NOCASE,
+  Filialbezeichnung TEXT COLLATE NOCASE, DummyMarker BOOLEAN DEFAULT 0, AuswertungsDatum DATETIME,
+  AuswertungsZeit DATETIME, IdentPKey INT PRIMARY KEY, Export INT, Endbestand DOUBLE, OrgIdentPKey INT);
+
+CREATE TABLE Buchungen (
+  Filiale TEXT COLLATE NOCASE, Kasse INT, Datum DATETIME, KaBuNr INT, Mitarbeiter TEXT COLLATE NOCASE,
+  Steuersatz DOUBLE, BarBetrag DOUBLE, UnBarBetrag DOUBLE, Buchungstext TEXT COLLATE NOCASE,
+  BelegNummer TEXT COLLATE NOCASE, Status TEXT COLLATE NOCASE, iStatus1 INT, iStatus2 INT, UnbarTyp TEXT COLLATE NOCASE,
+  BuchungstextNr DOUBLE, Lagerort TEXT COLLATE NOCASE, Debitor TEXT COLLATE NOCASE, Vorfallcode TEXT COLLATE NOCASE,
+  GegenkontoKasse TEXT COLLATE NOCASE, Buchungskonto TEXT COLLATE NOCASE, GKonto1 TEXT COLLATE NOCASE,
+  GKonto2 TEXT COLLATE NOCASE, GKonto3 TEXT COLLATE NOCASE, GKonto4 TEXT COLLATE NOCASE, Bemerkung TEXT COLLATE NOCASE,
+  Mahnbereich TEXT COLLATE NOCASE, Kundennummer TEXT COLLATE NOCASE, Info TEXT COLLATE NOCASE,
+  Filialbezeichnung TEXT COLLATE NOCASE, Uhrzeit DATETIME, Export INT, Exportdatum DATETIME, Exportzeit DATETIME,
+  PRIMARY KEY (Filiale, KaBuNr));
+
+CREATE TABLE Bestellungen (
+  Filiale TEXT COLLATE NOCASE, Kasse INT, Lagerort TEXT COLLATE NOCASE, Debitor TEXT COLLATE NOCASE,
+  ArtNr TEXT COLLATE NOCASE, ArtBez TEXT COLLATE NOCASE, Empfaenger TEXT COLLATE NOCASE,
+  Lieferant_kurz TEXT COLLATE NOCASE, Lieferant TEXT COLLATE NOCASE, Bestellungsnr TEXT COLLATE NOCASE, BestPos INT,
+  Menge DOUBLE, Einzel_ek DOUBLE, ME TEXT COLLATE NOCASE, ArtBestNr TEXT COLLATE NOCASE, Bestelldatum DATETIME,
+  Uhrzeit DATETIME, frei1 TEXT COLLATE NOCASE, Gesamtpreis DOUBLE, Status TEXT COLLATE NOCASE,
+  Filialbezeichnung TEXT COLLATE NOCASE, Export INT, Exportdatum DATETIME, Exportzeit DATETIME,
+  PRIMARY KEY (Filiale, Bestellungsnr, BestPos));
+
+CREATE TABLE WEWA (
+  Filiale TEXT COLLATE NOCASE, Kasse INT, ArtikelNr TEXT COLLATE NOCASE, Datum DATETIME, Menge DOUBLE,
+  Restmenge DOUBLE, HDatum DATETIME, Buchtext TEXT COLLATE NOCASE, LfdNr INT, EK DOUBLE,
+  ArtBezeichnung TEXT COLLATE NOCASE, Lieferant TEXT COLLATE NOCASE, Lagerort TEXT COLLATE NOCASE,
+  Debitor TEXT COLLATE NOCASE, BestellNummer TEXT COLLATE NOCASE, BestellPosition TEXT COLLATE NOCASE,
+  frei1 TEXT COLLATE NOCASE, EndlieferKennzeichen TEXT COLLATE NOCASE, BestellungsNummer TEXT COLLATE NOCASE,
+  Lieferscheinnummer TEXT COLLATE NOCASE, Uhrzeit DATETIME, Filialbezeichnung TEXT COLLATE NOCASE,
+  WBP1 TEXT COLLATE NOCASE, WBP2 TEXT COLLATE NOCASE, WBP3 TEXT COLLATE NOCASE, WBP4 TEXT COLLATE NOCASE,
+  WBP5 TEXT COLLATE NOCASE, Bemerkung TEXT COLLATE NOCASE, Mitarbeiter TEXT COLLATE NOCASE, VKPreis DOUBLE,
+  Warengruppe TEXT COLLATE NOCASE, Erfassungsdatum DATETIME, Export INT, Exportdatum DATETIME, Exportzeit DATETIME,
+  BarBetrag DOUBLE, UnBarBetrag DOUBLE,
+  PRIMARY KEY (Filiale, LfdNr, ArtikelNr));
+
+CREATE TABLE Bestandsdaten (
+  Lagerort TEXT COLLATE NOCASE, Datum DATETIME, ArtikelNr TEXT COLLATE NOCASE, Artikelbezeichnung TEXT COLLATE NOCASE,
+  Warengruppe TEXT COLLATE NOCASE, Lieferant TEXT COLLATE NOCASE, Steuer DOUBLE, Sollbestand DOUBLE,
+  Istbestand DOUBLE, Diffbestand DOUBLE, Lagerwert DOUBLE, Lagerdiffwert DOUBLE, Verkaufswert DOUBLE,
+  Verkaufsdiffwert DOUBLE, Kennzeichen TEXT COLLATE NOCASE, Zaehler TEXT COLLATE NOCASE, Marker TEXT COLLATE NOCASE,
+  ImportKZ TEXT COLLATE NOCASE, BarBetrag DOUBLE, UnBarBetrag DOUBLE,
+  PRIMARY KEY (Lagerort, Datum, ArtikelNr, Zaehler));
+
+CREATE TABLE Abverkauf_Buchungen_SAP (
+  Zaehler INT PRIMARY KEY, Lagerort TEXT COLLATE NOCASE, GVC TEXT COLLATE NOCASE, Vorzeichen TEXT COLLATE NOCASE,
+  ZA TEXT COLLATE NOCASE, Steuerkey TEXT COLLATE NOCASE, Gesamtbetrag DOUBLE, PSPmitNorm TEXT COLLATE NOCASE,
+  SAPDatum TEXT COLLATE NOCASE, Buchungstext TEXT COLLATE NOCASE);

@@ -1,0 +1,191 @@
+Imports System.Reflection
+
+Public Class Form1Tests
+    Private f As Form1
+
+    Private Function Feld(name As String, Optional c As Control = Nothing) As Control
+        Return If(c, f).Controls.Find(name, True)(0)
+    End Function
+
+    Private Sub Menue(name As String, Optional items As ToolStripItemCollection = Nothing)
+        For Each i As ToolStripMenuItem In If(items, CType(Feld("ZAM_Menu"), MenuStrip).Items)
+            If i.Name = name Then i.PerformClick() Else Menue(name, i.DropDownItems)
+        Next
+    End Sub
+
+    Private Function Offen(typ As String) As Form
+        Return Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(o) o.GetType().Name = typ)
+    End Function
+
+    ' Startet das Hauptfenster wie das Programm (Form1_Load im Demo-Modus).
+    Private Sub Starten()
+        Datenordner()
+        UI(Sub()
+               f = New Form1
+               f.Show()
+           End Sub)
+    End Sub
+
+    Private Sub Schliessen()
+        UI(Sub()
+               For Each o In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Assembly Is GetType(Form1).Assembly).ToList()
+                   o.Close()
+               Next
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Hauptfenster_oeffnet_mit_Menue_Panel_und_Auswahl()
+        Starten()
+        UI(Sub()
+               Assert.StartsWith("DEMO POS.expert", f.Text)
+               Assert.Equal(4, CType(Feld("ZAM_Menu"), MenuStrip).Items.Count)
+               Assert.Equal(18, CType(Feld("ZAM_Menu"), MenuStrip).Items.Cast(Of ToolStripMenuItem).Sum(Function(i) 1 + i.DropDownItems.Count))
+               Assert.True(Feld("Panel1").Visible)
+               Assert.False(Feld("InfoPanel").Visible)
+               Assert.Equal(47, CType(Feld("ComboBox1"), ComboBox).Items.Count)
+               Assert.Equal(30, CType(Feld("ComboBox5"), ComboBox).Items.Count)
+               Assert.Equal(10, CType(Feld("ComboBox7"), ComboBox).Items.Count)
+               Assert.False(Feld("ComboBox12").Visible)
+           End Sub)
+        Assert.Empty(Meldungen)
+        Schliessen()
+    End Sub
+
+    <Fact>
+    Public Sub Feldkatalog_hat_die_Spaltennamen_der_Auswertung()
+        Datenordner()
+        FuelleAuswahl()
+        For Each a In {Auswahl, BAuswahl, EAuswahl, FAuswahl, GAuswahl}
+            Assert.DoesNotContain(Nothing, a.Cast(Of String))
+        Next
+        Assert.Equal("", Auswahl(1, 3))
+        Dim texte = {80, 81, 82, 83, 84, 85, 86, 87, 64, 92, 93, 94, 102}
+        Dim zeilen = {6, 7, 8, 9, 10, 11, 12, 13, 17, 18, 19, 20, 28}
+        For i = 0 To zeilen.Length - 1
+            Assert.Equal(strGlobalText(1, texte(i)), Auswahl(zeilen(i), 1))
+        Next
+        Assert.Equal("Bestelldatum", EAuswahl(12, 2))
+    End Sub
+
+    <Fact>
+    Public Sub Menue_oeffnet_die_Fenster()
+        Starten()
+        Dim ziele = {"BeständeToolStripMenuItem:Form3", "BestellungenToolStripMenuItem:Form9", "BestandsdatenToolStripMenuItem:FormN1",
+                     "WareneingangAusgangToolStripMenuItem:FormN2", "KassenbuchToolStripMenuItem:FormKassenbuch", "GrafikToolStripMenuItem:Form5",
+                     "BuchungenToolStripMenuItem:FormBuchungen", "MDFUEToolStripMenuItem:FormDFUE", "FunktionenToolStripMenuItem:FormFunktionen"}
+        For Each z In ziele
+            UI(Sub() Menue(z.Split(":"c)(0)))
+            UI(Sub() Assert.NotNull(Offen(z.Split(":"c)(1))))
+        Next
+        UI(Sub()
+               Menue("MKonfigurationToolStripMenuItem")
+               Menue("ExportToolStripMenuItem")
+               Menue("DruckenToolStripMenuItem")
+               Menue("MenüAnausToolStripMenuItem")
+               Assert.Equal(0, Feld("Panel1").Width)
+               Menue("MenüAnausToolStripMenuItem")
+               Assert.Equal(246, Feld("Panel1").Width)
+           End Sub)
+        Assert.Contains(Meldungen, Function(m) m.StartsWith("Dialog:Form4"))
+        Assert.Contains(strGlobalText(1, 49), Meldungen)
+        Assert.Contains(strGlobalText(1, 50), Meldungen)
+        Assert.Same(Feld("DGrid1"), objGraphDataGrid)
+        Schliessen()
+        Starten()
+        UI(Sub()
+               Menue("BeendenToolStripMenuItem")
+               Assert.True(f.IsDisposed)
+               Assert.True(G_PROGRAMM_WIRD_GLEICH_BEENDET)
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Demo_verweigert_die_Auswertung()
+        Starten()
+        UI(Sub() CType(Feld("Button1"), Button).PerformClick())
+        Assert.Equal(strGlobalText(5, 40), Assert.Single(Meldungen))
+        Schliessen()
+    End Sub
+
+    ' Die Auswertung hinter der Demo-Sperre, einmal nach Filiale, einmal nach Monat gruppiert.
+    <Fact>
+    Public Sub Auswertung_gruppiert_nach_Filiale_und_nach_Monat()
+        Starten()
+        Sql("INSERT INTO Abverk (BonNr, Filiale, Kasse, Datum, Menge, Gesamtpreis, Steuer, EKPreis, Vorgangsnummer) VALUES " &
+            "('A1','1',1,'2024-01-05 00:00:00',1,10,19,5,'V1'), ('A2','1',1,'2024-02-06 00:00:00',2,20,19,5,'V2'), ('A3','2',1,'2024-02-07 00:00:00',1,5,19,2,'V3')")
+        Dim summen = Function(zeile As Integer)
+                         Dim t = objDSet1.Tables("Abverk")
+                         Return String.Join(" ", t.Rows.Cast(Of DataRow).OrderBy(Function(r) CStr(r(0))).Select(Function(r) CStr(r(0)) & "=" & CDbl(r(strGlobalText(1, 103)))))
+                     End Function
+        UI(Sub()
+               bZAMDemo = False
+               CType(Feld("ComboBox1"), ComboBox).SelectedIndex = 1
+               CType(Feld("Button1"), Button).PerformClick()
+               Assert.Equal("1=30 2=5", summen(0))
+               CType(Feld("ComboBox1"), ComboBox).SelectedIndex = 8
+               CType(Feld("Button1"), Button).PerformClick()
+               Assert.Equal("1=10 2=25", summen(0))
+               bZAMDemo = True
+           End Sub)
+        Assert.Empty(Meldungen)
+        Schliessen()
+    End Sub
+
+    <Fact>
+    Public Sub Konfiguration_speichern_aendern_laden()
+        Starten()
+        UI(Sub()
+               Dim c1 = CType(Feld("ComboBox1"), ComboBox)
+               c1.SelectedIndex = 2
+               Feld("TextBox9").Text = "7"
+               CType(Feld("CheckBox1"), CheckBox).Checked = True
+               CType(Feld("ComboBox6"), ComboBox).SelectedIndex = 3
+               CType(Feld("Button8"), Button).PerformClick()
+               c1.SelectedIndex = 5
+               Feld("TextBox9").Text = ""
+               CType(Feld("Button9"), Button).PerformClick()
+               Assert.Equal(2, c1.SelectedIndex)
+               Assert.Equal("7", Feld("TextBox9").Text)
+               Assert.Equal("<>", Feld("CheckBox1").Text)
+               ' Gruppe 2: eigener Block hinter den Konfigurationen.
+               f.Selektion_Gruppierungen_Konfigsave_AnAus(2)
+               CType(Feld("ComboBox12"), ComboBox).SelectedIndex = 1
+               CType(Feld("Button18"), Button).PerformClick()
+               CType(Feld("Button19"), Button).PerformClick()
+               Assert.Equal(0, c1.SelectedIndex)
+               CType(Feld("Button17"), Button).PerformClick()
+               Assert.Equal(2, c1.SelectedIndex)
+           End Sub)
+        Assert.True(File.Exists(strVorlagenVerzeichnis & "Konfig3.ini"))
+        Assert.True(File.Exists(strVorlagenVerzeichnis & "Konfig" & (2 * G_i_Anzahl_KonfigDateien + 3) & ".ini"))
+        Schliessen()
+    End Sub
+
+    <Fact>
+    Public Sub CheckBox2_wechselt_die_Verkaufstabelle()
+        Starten()
+        UI(Sub()
+               CType(Feld("CheckBox2"), CheckBox).Checked = True
+               Assert.Equal(strAbverkaufsTabelle_bearbeitet, strGlobalAbverkaufsTabelle)
+               CType(Feld("CheckBox2"), CheckBox).Checked = False
+               Assert.Equal(strAbverkaufsTabelle_unbearbeitet, strGlobalAbverkaufsTabelle)
+           End Sub)
+        Schliessen()
+    End Sub
+
+    <Fact>
+    Public Sub Kassenbuch_oeffnet_Form15_zur_Zeile()
+        Starten()
+        Sql("INSERT INTO Kassenbuecher (Filiale, Kasse, Monat, Jahr, Datum, Buchungstext, IdentPKey) VALUES ('12',1,3,2024,'2024-03-04 00:00:00','Wechselgeld',1)")
+        UI(Sub() Menue("KassenbuchToolStripMenuItem"))
+        UI(Sub()
+               Dim liste = CType(Feld("DataGridView1", Offen("FormKassenbuch")), DataGridView)
+               GetType(DataGridView).GetMethod("OnCellDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(liste, {New DataGridViewCellEventArgs(0, 0)})
+               Assert.Equal("12", HoleEintrag(G_ANGEKLICKTE_KASSENBUCHZEILE_FUER_FORM15, 1, ";"))
+               Assert.Equal(#3/4/2024#, CDate(HoleEintrag(G_ANGEKLICKTE_KASSENBUCHZEILE_FUER_FORM15, 5, ";")))
+               Assert.NotNull(Offen("Form15"))
+           End Sub)
+        Schliessen()
+    End Sub
+End Class

@@ -1,0 +1,119 @@
+Imports System.Reflection
+
+' Import der Kassendateien (Start, Timer3) und SAP-Export.
+Public Class ImportTests
+    Private f As Form1
+    Private ordner As String
+
+    ' Kleine Dateien nach den Formaten A (Abverk), D (Buchungen, eine Zeile mit falscher KaBuNr), E und F.
+    Private Const ZeilenA As String = "12;3;4711;Anna;05.03.2016;10:15:30;A100;Brot;2;1,50;0;3,00;BAR;WG1;7;K1;;;;1;0,80;0,80;;;;L01" & vbLf &
+                                "12;3;4711;Anna;05.03.2016;10:15:30;B200;Milch;1;0,99;0;0,99;BAR;WG2;7;;;;;2;0,50;0,50;;;;L01" & vbLf &
+                                "12;3;4712;Anna;05.03.2016;10:16:00;A100;Brot;1;1,50;0;1,50;LIEF;WG1;7;K1;;;;1;0,80;0,80;;;;L01;D9;;;;0"
+    Private Const ZeilenD As String = "12;3;1001;05.03.2016;Anna;19;50,00;0;4;B77;Bareinzahlung;;L01;;V1;1600;8400" & vbLf &
+                                "12;3;X1;05.03.2016;Anna;19;50,00;0;4;B78;Kaputt;;L01"
+    Private Const ZeilenE As String = "12;L01;D1;A100;Brot;Empf;LF;Lieferant 1;BST-1;1;10;0,80;ST;LA100;05.03.2016;09:00:00;P1"
+    Private Const ZeilenF As String = "12;3;A100;05.03.2016;10;0;05.03.2016;Wareneingang;1;0,80;Brot;Lieferant 1;L01;D1;BST-1;1;P1;1"
+
+    Private Sub Datei(name As String, inhalt As String)
+        File.WriteAllText(ordner & "Import/" & name, inhalt & vbLf)
+    End Sub
+
+    Private Function Anzahl(tabelle As String) As Long
+        Return CLng(Sql("SELECT count(*) FROM " & tabelle).Rows(0)(0))
+    End Function
+
+    ' Startet das Hauptfenster wie das Programm; vorher liegen die Dateien im Importordner.
+    Private Sub Starten(Optional dateien As Action = Nothing, Optional ini As String = "")
+        ordner = Datenordner()
+        File.AppendAllText(ordner & "ZAM.ini", ini)
+        If dateien IsNot Nothing Then dateien()
+        UI(Sub()
+               f = New Form1
+               f.Show()
+           End Sub)
+    End Sub
+
+    Private Sub Schliessen()
+        UI(Sub() f.Close())
+    End Sub
+
+    <Fact>
+    Public Sub Start_liest_Dateien_ein_Fehlerzeile_in_Fehlerdatei()
+        Starten(Sub()
+                    Datei("Abverk1.txt", ZeilenA)
+                    Datei("Buchung1.txt", ZeilenD)
+                End Sub)
+        Assert.Equal(3, Anzahl("Abverk"))
+        Assert.Equal(1, Anzahl("Buchungen"))
+        Assert.StartsWith(strGlobalText(1, 197) & " 2 " & strGlobalText(1, 198), Assert.Single(Meldungen))
+        Assert.StartsWith("X1: ", File.ReadAllText(ordner & "Import/Buchung1.txt.err").TrimStart(ChrW(&HFEFF)))
+        ' Übrig bleiben Fehler- und Restdatei; die Kopien der Eingaben liegen in der Importsicherung.
+        Assert.Equal(2, Directory.GetFiles(ordner & "Import").Length)
+        Assert.Equal(2, Directory.GetFiles(strSicherungsPfad).Length)
+        Schliessen()
+    End Sub
+
+    <Fact>
+    Public Sub Dieselben_Dateien_nochmal_ersetzen_ohne_Doppel()
+        Starten()
+        For i = 1 To 2
+            Datei("Abverk1.txt", ZeilenA)
+            Datei("Buchung1.txt", ZeilenD)
+            UI(Sub()
+                   Assert.Equal(1, f.DateienEinlesen("A", True))
+                   Assert.Equal(1, f.DateienEinlesen("D", True))
+               End Sub)
+        Next
+        Assert.Equal(3, Anzahl("Abverk"))
+        Assert.Equal(1, Anzahl("Buchungen"))
+        Schliessen()
+    End Sub
+
+    <Fact>
+    Public Sub Timer_liest_ein_und_schreibt_beide_Protokolle()
+        Starten(, "IETimer=" & Format(Now.AddMinutes(-1), "HH:mm") & vbLf & "IETImportKontrollDatei=1" & vbLf)
+        Datei("Abverk1.txt", ZeilenA)
+        Dim start = G_IMPORTEXPORT_TIMER_START
+        UI(Sub()
+               Assert.Equal("x", Threading.Thread.CurrentThread.CurrentCulture.Name & " " & start & " " & Threading.Thread.CurrentThread.CurrentUICulture.Name & " " & Now)
+               f.GetType().GetMethod("Timer3_Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
+               Assert.Equal(CDate(start).AddDays(1), CDate(G_IMPORTEXPORT_TIMER_START))
+           End Sub)
+        Assert.Equal(3, Anzahl("Abverk"))
+        For Each log In {"TimerImportGesamt.log", "AktuellerTimerImport.log"}
+            Assert.Contains("Abverk1.txt: ---OK", File.ReadAllText(strSicherungsPfad & "/Protokol/" & log))
+        Next
+        Assert.True(File.Exists(strImportKontrollDateiName.Replace("\", "/")))
+        Assert.Empty(Meldungen)
+        Schliessen()
+    End Sub
+
+    <Fact>
+    Public Sub SAP_Export_schreibt_vier_Dateien_und_nichts_doppelt()
+        Starten(Sub()
+                    Datei("Abverk1.txt", ZeilenA)
+                    Datei("Buchung1.txt", ZeilenD)
+                    Datei("Bestell1.txt", ZeilenE)
+                    Datei("WEWA1.txt", ZeilenF)
+                End Sub)
+        Dim sap = ordner & "SAP/"
+        Directory.CreateDirectory(sap)
+        strSAPABExport = sap & "Abverkauf.txt" : strSAPBUExport = sap & "Buchung.txt"
+        strSAPBSExport = sap & "Bestell.csv" : strSAPWEExport = sap & "WarenE.txt"
+        Meldungen.Clear()
+        UI(Sub()
+               bFENVIRO = True
+               f.SAP_Export("A")
+               Assert.Equal("", String.Join(" ", Directory.GetFiles(sap)))
+               f.SAP_Export("A")
+               bFENVIRO = False
+           End Sub)
+        Assert.Equal(4, Directory.GetFiles(sap).Length)
+        Assert.Equal({strGlobalText(1, 210) & vbCr, strGlobalText(1, 211) & vbCr}, Meldungen)
+        Assert.Contains("LIEF_12-4712_1;", File.ReadAllText(Directory.GetFiles(sap, "Abverkauf*")(0)))
+        For Each t In {"Abverk", "Buchungen", "Bestellungen", "WEWA"}
+            Assert.Equal(0, CLng(Sql("SELECT count(*) FROM " & t & " WHERE Export IS NOT 1").Rows(0)(0)))
+        Next
+        Schliessen()
+    End Sub
+End Class
