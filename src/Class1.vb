@@ -123,7 +123,9 @@ Public Class Class1
 
 
             Try
-                If MSDE = True Then
+                If UCase(Left(strSQLConnection, 6)) = "DELETE" Or UCase(Left(strSQLConnection, 6)) = "UPDATE" Or UCase(Left(strSQLConnection, 6)) = "INSERT" Then
+                    ' Änderungen laufen nur einmal, mit ExecuteNonQuery weiter unten.
+                ElseIf MSDE = True Then
                     SQL_objDAdapter.Fill(objDSet, strAktTabelle)
                 Else
                     objDAdapter.Fill(objDSet, strAktTabelle)

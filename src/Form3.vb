@@ -822,7 +822,7 @@ Public Class Form3
             If bKeineGruppierung = False Then
                 'Summenspalten ausrichten
                 For zz = 1 To C1TrueDBGrid1.Columns.Count
-                    If zz > iDatenbankNummer + 7 Then
+                    If zz > iDatenbankNummer + 6 Then
                         C1TrueDBGrid1.Columns(zz - 1).NumberFormat = "Standard"
                         C1TrueDBGrid1.Splits(0).DisplayColumns(zz - 1).Style.HorizontalAlignment = AlignHorzEnum.Far
                     End If

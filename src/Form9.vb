@@ -151,8 +151,8 @@ Public Class Form9
     End Sub
 
     ''' <summary>
-    ''' An empty grid is not printed. G_DRUCKEN_MIT_LuL selects printing from objDSet1 instead of
-    ''' from the grid.
+    ''' An empty grid is not printed. G_DRUCKEN_MIT_LuL selects printing from objTMPDSet, the data
+    ''' set of the grid, instead of from the grid.
     ''' </summary>
     Private Sub EDruck()
         If C1TrueDBGrid1.Splits(0).Rows.Count = 0 Then
@@ -163,7 +163,7 @@ Public Class Form9
 
         If G_DRUCKEN_MIT_LuL = True Then
 
-            Drucken_Grafik.LuLDrucken1(objDSet1, "Bestellungen")
+            Drucken_Grafik.LuLDrucken1(objTMPDSet, "Bestellungen")
 
         Else
 
@@ -1169,7 +1169,7 @@ Public Class Form9
 
     End Sub
 
-    Private Sub TextBox15_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox15.LostFocus
+    Private Sub TextBox11_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox11.LostFocus
         strTextFeldEingabePruefungsErg = Pruefe_Eingabe(TextBox11, "iZahl")
 
     End Sub

@@ -81,14 +81,14 @@ Public Class FormN1
     End Sub
 
     Private Sub FDruck()
-        ' Printing needs at least one row. The LuL path prints objDSet1, while the other path
+        ' Printing needs at least one row. The LuL path prints objTMPDSet, while the other path
         ' prints from the grid's PrintInfo.
         If Me.C1TrueDBGrid1.Splits(0).Rows.Count = 0 Then
             MsgBox(strGlobalText(9, 54))
             Exit Sub
         End If
         If G_DRUCKEN_MIT_LuL Then
-            LuLDrucken1(objDSet1, "Bestandsdaten")
+            LuLDrucken1(objTMPDSet, "Bestandsdaten")
         Else
             Drucken(Me.C1TrueDBGrid1.PrintInfo, Me.C1TrueDBGrid1.Columns.Count, 11)
         End If

@@ -105,10 +105,10 @@ Public Class FormN2
             MsgBox(strGlobalText(7, 54))
             Exit Sub
         End If
-        ' With List & Label, printing uses objDSet1 and table "WEWA" instead of the grid's own
+        ' With List & Label, printing uses objTMPDSet and table "WEWA" instead of the grid's own
         ' print.
         If G_DRUCKEN_MIT_LuL Then
-            LuLDrucken1(objDSet1, "WEWA")
+            LuLDrucken1(objTMPDSet, "WEWA")
             Exit Sub
         End If
 

@@ -72,7 +72,7 @@ Public Class Form1Tests
     Public Sub Menue_oeffnet_die_Fenster()
         Starten()
         Dim ziele = {"BeständeToolStripMenuItem:Form3", "BestellungenToolStripMenuItem:Form9", "BestandsdatenToolStripMenuItem:FormN1",
-                     "WareneingangAusgangToolStripMenuItem:FormN2", "KassenbuchToolStripMenuItem:FormKassenbuch", "GrafikToolStripMenuItem:Form5",
+                     "WareneingangAusgangToolStripMenuItem:FormN2", "KassenbuchToolStripMenuItem:FormKassenbuch",
                      "BuchungenToolStripMenuItem:FormBuchungen", "MDFUEToolStripMenuItem:FormDFUE", "FunktionenToolStripMenuItem:FormFunktionen"}
         For Each z In ziele
             UI(Sub() Menue(z.Split(":"c)(0)))
@@ -80,6 +80,7 @@ Public Class Form1Tests
         Next
         UI(Sub()
                Menue("MKonfigurationToolStripMenuItem")
+               Menue("GrafikToolStripMenuItem")
                Menue("ExportToolStripMenuItem")
                Menue("DruckenToolStripMenuItem")
                Menue("MenüAnausToolStripMenuItem")
@@ -88,6 +89,7 @@ Public Class Form1Tests
                Assert.Equal(246, Feld("Panel1").Width)
            End Sub)
         Assert.Contains(Meldungen, Function(m) m.StartsWith("Dialog:Form4"))
+        Assert.Contains(Meldungen, Function(m) m.StartsWith("Dialog:Form5"))
         Assert.Contains(strGlobalText(1, 49), Meldungen)
         Assert.Contains(strGlobalText(1, 50), Meldungen)
         Assert.Same(Feld("DGrid1"), objGraphDataGrid)

@@ -33,6 +33,14 @@ Public Class ImportTests
            End Sub)
     End Sub
 
+    ' Auf dem Fenster-Thread mit der Kultur, die Form1_Load dort setzt; UI() bringt die des Aufrufers mit.
+    Private Sub ImProgramm(a As Action)
+        UI(Sub()
+               Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(str_Aktuell_verwendete_Culture)
+               a()
+           End Sub)
+    End Sub
+
     Private Sub Schliessen()
         UI(Sub() f.Close())
     End Sub
@@ -50,6 +58,15 @@ Public Class ImportTests
         ' Übrig bleiben Fehler- und Restdatei; die Kopien der Eingaben liegen in der Importsicherung.
         Assert.Equal(2, Directory.GetFiles(ordner & "Import").Length)
         Assert.Equal(2, Directory.GetFiles(strSicherungsPfad).Length)
+        ' Die Auswertung (hinter der Demo-Sperre) zeigt die eingelesenen Zeilen, nach Filiale summiert.
+        ImProgramm(Sub()
+                       bZAMDemo = False
+                       CType(f.Controls.Find("ComboBox1", True)(0), ComboBox).SelectedIndex = 1
+                       CType(f.Controls.Find("Button1", True)(0), Button).PerformClick()
+                       bZAMDemo = True
+                       Dim r = objDSet1.Tables("Abverk").Rows.Cast(Of DataRow).Single()
+                       Assert.Equal("12=5,49", r(0) & "=" & r(strGlobalText(1, 103)))
+                   End Sub)
         Schliessen()
     End Sub
 
@@ -59,7 +76,7 @@ Public Class ImportTests
         For i = 1 To 2
             Datei("Abverk1.txt", ZeilenA)
             Datei("Buchung1.txt", ZeilenD)
-            UI(Sub()
+            ImProgramm(Sub()
                    Assert.Equal(1, f.DateienEinlesen("A", True))
                    Assert.Equal(1, f.DateienEinlesen("D", True))
                End Sub)
@@ -74,8 +91,7 @@ Public Class ImportTests
         Starten(, "IETimer=" & Format(Now.AddMinutes(-1), "HH:mm") & vbLf & "IETImportKontrollDatei=1" & vbLf)
         Datei("Abverk1.txt", ZeilenA)
         Dim start = G_IMPORTEXPORT_TIMER_START
-        UI(Sub()
-               Assert.Equal("x", Threading.Thread.CurrentThread.CurrentCulture.Name & " " & start & " " & Threading.Thread.CurrentThread.CurrentUICulture.Name & " " & Now)
+        ImProgramm(Sub()
                f.GetType().GetMethod("Timer3_Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
                Assert.Equal(CDate(start).AddDays(1), CDate(G_IMPORTEXPORT_TIMER_START))
            End Sub)
@@ -96,16 +112,20 @@ Public Class ImportTests
                     Datei("Bestell1.txt", ZeilenE)
                     Datei("WEWA1.txt", ZeilenF)
                 End Sub)
-        Dim sap = ordner & "SAP/"
+        Dim sap = ordner & "SAP\"
+        If Directory.Exists(sap) Then Directory.Delete(sap, True)
         Directory.CreateDirectory(sap)
         strSAPABExport = sap & "Abverkauf.txt" : strSAPBUExport = sap & "Buchung.txt"
         strSAPBSExport = sap & "Bestell.csv" : strSAPWEExport = sap & "WarenE.txt"
         Meldungen.Clear()
-        UI(Sub()
+        ImProgramm(Sub()
                bFENVIRO = True
-               f.SAP_Export("A")
-               Assert.Equal("", String.Join(" ", Directory.GetFiles(sap)))
-               f.SAP_Export("A")
+               Dim m = CType(f.Controls.Find("ZAM_Menu", True)(0), MenuStrip)
+               Assert.Equal("", String.Join(",", m.Items.Cast(Of ToolStripItem).Select(Function(i) i.Name & ":" & String.Join("/", CType(i, ToolStripMenuItem).DropDownItems.Cast(Of ToolStripItem).Select(Function(j) j.Name)))))
+               Dim fibu = CType(f.Controls.Find("ZAM_Menu", True)(0), MenuStrip).Items.Find("MFiBuExportToolStripMenuItem", True)(0)
+               fibu.PerformClick()
+               Assert.Equal(4, Directory.GetFiles(sap).Length)
+               fibu.PerformClick()
                bFENVIRO = False
            End Sub)
         Assert.Equal(4, Directory.GetFiles(sap).Length)

@@ -17,24 +17,30 @@ Public Module TestUmgebung
     ''' <summary>Sieht einen modalen Dialog an, bevor er geschlossen wird (True: schon erledigt).</summary>
     Public BeiDialog As Func(Of Form, Boolean)
     Private ReadOnly Erledigt As New HashSet(Of Form)
+    ''' <summary>Die Kultur des Fenster-Threads (Mono gibt bei Invoke die des Aufrufers mit); wie SetzeLokal beim Start.</summary>
+    Private Kultur As New Globalization.CultureInfo("de-DE")
 
     ''' <summary>Führt a auf dem Fenster-Thread aus und gibt dessen Fehler weiter.</summary>
     Public Sub UI(a As Action)
         If Fenster Is Nothing Then Starten()
         Dim fehler As Exception = Nothing
-        Fenster.Invoke(New MethodInvoker(Sub()
+        Dim ergebnis = Fenster.BeginInvoke(New MethodInvoker(Sub()
+                                             Thread.CurrentThread.CurrentCulture = Kultur
                                              Try
                                                  a()
                                              Catch ex As Exception
                                                  fehler = ex
                                              End Try
+                                             Kultur = Thread.CurrentThread.CurrentCulture
                                          End Sub))
+        If Not ergebnis.AsyncWaitHandle.WaitOne(TimeSpan.FromMinutes(2)) Then Throw New TimeoutException("Der Fenster-Thread antwortet nicht.")
         If fehler IsNot Nothing Then Throw New Exception(fehler.ToString(), fehler)
     End Sub
 
     Private Sub Starten()
         Dim bereit As New ManualResetEvent(False)
         Dim t As New Thread(Sub()
+                                AddHandler Application.ThreadException, Sub(s, ev) Meldungen.Add("Ausnahme:" & ev.Exception.Message)
                                 Fenster = New Form With {.ShowInTaskbar = False}
                                 Dim h = Fenster.Handle
                                 Dim uhr As New System.Windows.Forms.Timer With {.Interval = 100}
@@ -50,6 +56,14 @@ Public Module TestUmgebung
     End Sub
 
     Private Sub Beantworten(sender As Object, e As EventArgs)
+        Try
+            DialogeBeantworten()
+        Catch ex As Exception
+            Meldungen.Add("Fehler:" & ex.Message)
+        End Try
+    End Sub
+
+    Private Sub DialogeBeantworten()
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If Not f.Modal OrElse Not f.Visible OrElse Erledigt.Contains(f) Then Continue For
             Erledigt.Add(f)
