@@ -1,6 +1,6 @@
 ' Stand-in for the ComponentOne TrueDBGrid's PrintInfo (namespace C1.Win.C1TrueDBGrid): prints the
-' grid's captions, cell texts and column footers through a PrintDocument shown in a
-' System.Windows.Forms.PrintPreviewDialog, with page header and page footer (\p page, \P pages).
+' grid's captions, cell texts and column footers through a PrintDocument shown in the print preview
+' of Listendruck.vb (Vorschaudokument), with page header and page footer (\p page, \P pages).
 Imports System.Drawing.Printing
 
 Namespace C1.Win.C1TrueDBGrid
@@ -42,23 +42,15 @@ Namespace C1.Win.C1TrueDBGrid
         End Property
 
         Public Sub PrintPreview()
-            Using doc As New PrintDocument, dlg As New PrintPreviewDialog
-                doc.DefaultPageSettings = PageSettings
+            Using doc As New Vorschaudokument
+                doc.DocumentName = mGrid.FindForm()?.Text
+                Try
+                    doc.Querformat = PageSettings.Landscape
+                Catch ex As InvalidPrinterException
+                End Try
                 AddHandler doc.BeginPrint, AddressOf Beginnen
                 AddHandler doc.PrintPage, AddressOf SeiteDrucken
-                ' Ohne gueltigen Drucker zeigt Mono keine Vorschau: der Fehler geht an den Aufrufer.
-                If Not doc.PrinterSettings.IsValid Then Throw New InvalidPrinterException(doc.PrinterSettings)
-                dlg.Document = doc
-                dlg.Text = mGrid.FindForm()?.Text
-                With mGrid.PreviewInfo
-                    If .ZoomFactor > 0 Then dlg.PrintPreviewControl.Zoom = .ZoomFactor / 100
-                    If Not .Size.IsEmpty Then
-                        dlg.StartPosition = FormStartPosition.Manual
-                        dlg.Location = .Location
-                        dlg.Size = .Size
-                    End If
-                End With
-                dlg.ShowDialog()
+                doc.Vorschau()
             End Using
         End Sub
 

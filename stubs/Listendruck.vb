@@ -9,6 +9,9 @@ Imports System.Drawing.Printing
 Friend Class Vorschaudokument
     Inherits PrintDocument
 
+    ' Querformat: die Seiten sind breiter als hoch.
+    Public Property Querformat As Boolean
+
     ' Shows the pages in a print preview (modal form "Druckvorschau"). Mono's PrintPreviewDialog
     ' needs an installed printer even for the preview, so the pages are drawn into images here.
     ' Its button "Drucken" sends the document to the printer; an error there is shown.
@@ -35,7 +38,7 @@ Friend Class Vorschaudokument
     ' The pages as images of an A4 sheet (1 pixel = 1/100 inch, 1 inch margins).
     Private Function Seiten() As List(Of Bitmap)
         Dim l As New List(Of Bitmap)
-        Dim seite As New Rectangle(0, 0, 827, 1169)
+        Dim seite As Rectangle = If(Querformat, New Rectangle(0, 0, 1169, 827), New Rectangle(0, 0, 827, 1169))
         OnBeginPrint(New PrintEventArgs)
         Do
             Dim b As New Bitmap(seite.Width, seite.Height)
