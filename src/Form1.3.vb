@@ -1089,8 +1089,8 @@ Partial Public Class Form1
         bGLBLSizing = True
         bImportAutomatik = False
 
-        ' 6 is the Yes answer, which starts an evaluation (the Start button) at once. iErgebnis
-        ' stays 0 when no question was asked.
+        ' 6 is the Yes answer, which starts an evaluation at once. iErgebnis stays 0 when no
+        ' question was asked.
         If iErgebnis = 6 Then
             Button1_Click(sender, e)
         End If

@@ -140,10 +140,9 @@ Partial Public Class Form1
     End Sub
 
     Private Sub GrafikToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles GrafikToolStripMenuItem.Click
-        ' Modal: Form5 draws from the grid that objGraphDataGrid points to.
         objGraphDataGrid = DGrid1
         Dim F As New Form5
-        F.ShowDialog()
+        F.Show()
     End Sub
 
     Private Sub MenüAnausToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenüAnausToolStripMenuItem.Click

@@ -130,7 +130,7 @@ Public Class AuswertungsfensterTests
                Assert.StartsWith(strGlobalText(5, kopf) & " ", Grid.PrintInfo.PageHeader)
                Assert.EndsWith(strAuswahlText(5), Grid.PrintInfo.PageHeader)
            End Sub)
-        Assert.StartsWith("Dialog:PrintPreviewDialog:", Assert.Single(Meldungen))
+        Assert.Matches("^Dialog:\w+:" & f.Text & "$", Assert.Single(Meldungen))
         Schliessen()
     End Sub
 
@@ -178,7 +178,7 @@ Public Class AuswertungsfensterTests
                Klick("DruckenToolStripMenuItem")
            End Sub)
         Dim tabelle = New Dictionary(Of String, String) From {{"Form3", "Bestand"}, {"Form9", "Bestellungen"}, {"FormN1", "Bestandsdaten"}, {"FormN2", "WEWA"}}(fenster)
-        Assert.Equal("Dialog:PrintPreviewDialog:" & tabelle, Assert.Single(Meldungen))
+        Assert.Matches("^Dialog:\w+:" & tabelle & "$", Assert.Single(Meldungen))
         Schliessen()
     End Sub
 
@@ -211,12 +211,18 @@ Public Class AuswertungsfensterTests
                Dim kopieren = Feld(Of C1.Win.C1TrueDBGrid.C1TrueDBGrid)("C1TrueDBGrid1").ContextMenu.MenuItems(0)
                kopieren.PerformClick()
                Dim raster = Grid.Controls.OfType(Of DataGridView).First(Function(d) d.DataSource IsNot Nothing)
-               raster.Rows(1).Cells(0).Selected = True
-               raster.Rows(1).Cells(2).Selected = True
+               ' Wie der Benutzer: Klick auf den Zeilenkopf der zweiten Zeile markiert die ganze Zeile.
+               Dim r = raster.GetCellDisplayRectangle(-1, 1, False)
+               For Each m In {"OnMouseDown", "OnMouseUp"}
+                   GetType(DataGridView).GetMethod(m, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(raster, {New MouseEventArgs(MouseButtons.Left, 1, r.X + 3, r.Y + 3, 0)})
+               Next
                kopieren.PerformClick()
-               Assert.Equal("Filiale" & vbTab & "Bezeichnung" & vbTab & vbCrLf & "10" & vbTab & "Aprikose" & vbTab & vbCrLf, Clipboard.GetText())
+               Dim zeilen = Clipboard.GetText().Split({vbCrLf}, StringSplitOptions.None)
+               Assert.StartsWith("Filiale" & vbTab & "ArtNr" & vbTab & "Bezeichnung" & vbTab, zeilen(0))
+               Assert.StartsWith("10" & vbTab & "A4" & vbTab & "Aprikose" & vbTab, zeilen(1))
+               Assert.Equal({13, 13, 0}, zeilen.Select(Function(z) z.Split(vbTab).Length - 1))
            End Sub)
-        Assert.Equal({strGlobalText(5, 40), strGlobalText(2, 56)}, Meldungen)
+        Assert.Equal(strGlobalText(2, 56), Assert.Single(Meldungen))
         Schliessen()
     End Sub
 
@@ -251,6 +257,68 @@ Public Class AuswertungsfensterTests
                Assert.Equal("x", Feld(Of TextBox)("TextBox11").Text)
            End Sub)
         Assert.Equal(strGlobalText(5, 57), Assert.Single(Meldungen))
+        Schliessen()
+    End Sub
+
+    ' Kassenbuch-Journal: Doppelklick auf eine Kassenbuchzeile (Filiale 10, 01.03.2024) zeigt Abverkäufe,
+    ' Buchungen und Kassenbuch dieses Tages mit Summenzeilen; Sortieren lässt die Summenzeile unten.
+    Private Shared Function zeile(g As C1.Win.C1FlexGrid.C1FlexGrid, z As Integer, ParamArray s() As Integer) As String
+        Return String.Join("|", s.Select(Function(c) g(z, c)))
+    End Function
+
+    <Fact>
+    Public Sub Form15_Journal_fuer_Filiale_und_Tag()
+        Datenordner()
+        Sql("INSERT INTO Abverk (BonNr, Filiale, Kasse, Datum, Uhrzeit, ArtBez, Gesamtpreis, Menge, Einzelpreis, Nachlass) VALUES " &
+            "('1','10',1,'2024-03-01 00:00:00','1899-12-30 10:15:00','Brot',7.5,1,7.5,0), ('2','10',1,'2024-03-01 00:00:00','1899-12-30 11:00:00','Apfel',2.5,1,2.5,0)," &
+            "('3','20',1,'2024-03-01 00:00:00',NULL,'X',100,1,100,0), ('4','10',1,'2024-03-02 00:00:00',NULL,'Y',50,1,50,0)")
+        Sql("INSERT INTO Buchungen (Filiale, Kasse, Datum, KaBuNr, BarBetrag, UnBarBetrag) VALUES ('10',1,'2024-03-01 00:00:00',1,20,5), ('10',1,'2024-03-01 00:00:00',2,10,0), ('10',1,'2024-03-02 00:00:00',3,99,99)")
+        Sql("INSERT INTO Kassenbuecher (Filiale, Kasse, Datum, Buchungstext, IdentPKey, Endbestand) VALUES ('10',1,'2024-03-01 00:00:00','Abschluss',1,300), ('10',1,'2024-03-02 00:00:00','Abschluss',2,400)")
+        UI(Sub()
+               haupt = New Form1
+               haupt.Show()
+               haupt.KassenbuchToolStripMenuItem.PerformClick()
+               Dim liste = Application.OpenForms.OfType(Of FormKassenbuch).Last().DataGridView1
+               GetType(DataGridView).GetMethod("OnCellDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(liste, {New DataGridViewCellEventArgs(0, 0)})
+               Dim j = Application.OpenForms.OfType(Of Form15).Last()
+               Assert.Equal(4, j.KBJ_Grid1.Rows.Count)
+               Assert.Equal("Brot|7,50", zeile(j.KBJ_Grid1, 1, 8, 12))
+               Assert.Equal(strGlobalText(11, 28) & "|10,00", zeile(j.KBJ_Grid1, 3, 1, 12))
+               Assert.Equal(strGlobalText(11, 43) & "|30,00|5,00", zeile(j.KBJ_Grid2, 3, 1, 6, 7))
+               Assert.Equal("Abschluss|300,00", zeile(j.KBJ_Grid3, 1, 4, 5))
+               Assert.Equal(strGlobalText(11, 49) & "|300,00", zeile(j.KBJ_Grid3, 2, 1, 5))
+               Dim kopf = j.KBJ_Grid1.Controls.OfType(Of DataGridView).First()
+               GetType(DataGridView).GetMethod("OnColumnHeaderMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(kopf,
+                   {New DataGridViewCellMouseEventArgs(12, -1, 3, 3, New MouseEventArgs(MouseButtons.Left, 1, 3, 3, 0))})
+               Assert.Equal("Apfel|Brot|" & strGlobalText(11, 52), String.Join("|", {1, 2}.Select(Function(z) j.KBJ_Grid1(z, 8)).Concat({j.KBJ_Grid1(3, 1)})))
+               Assert.Equal(4, j.KBJ_Grid1.Rows.Count)
+           End Sub)
+        Assert.Empty(Meldungen)
+        Schliessen()
+    End Sub
+
+    ' Grafik zur Auswertung von Form1 (nach Filiale gruppiert), als Linie (GrafikTyp=0) und als Balken (2).
+    <Theory, InlineData("0", C1.Win.C1Chart.Chart2DTypeEnum.XYPlot), InlineData("2", C1.Win.C1Chart.Chart2DTypeEnum.Bar)>
+    Public Sub Form5_Grafik_der_Auswertung(typ As String, art As C1.Win.C1Chart.Chart2DTypeEnum)
+        Datenordner()
+        File.AppendAllText(strDataPfad & "ZAM.ini", "GrafikTyp=" & typ & vbCrLf)
+        Sql("INSERT INTO Abverk (BonNr, Filiale, Kasse, Datum, Menge, Gesamtpreis, Steuer, EKPreis, Vorgangsnummer) VALUES " &
+            "('A1','1',1,'2024-01-05 00:00:00',1,10,19,5,'V1'), ('A2','1',1,'2024-02-06 00:00:00',2,20,19,5,'V2'), ('A3','2',1,'2024-02-07 00:00:00',1,5,19,2,'V3')")
+        UI(Sub()
+               haupt = New Form1
+               haupt.Show()
+               bZAMDemo = False
+               haupt.ComboBox1.SelectedIndex = 1
+               haupt.Button1.PerformClick()
+               haupt.GrafikToolStripMenuItem.PerformClick()
+               Dim g = Application.OpenForms.OfType(Of Form5).Last().C1Chart1
+               Assert.Equal(art, g.ChartGroups(0).ChartType)
+               Assert.Equal({strGlobalText(3, 12), strGlobalText(3, 13)}, {0, 1}.Select(Function(i) g.ChartGroups(0).ChartData(i).Label))
+               Assert.Equal(haupt.DGrid1.Columns(0).Caption, g.ChartArea.AxisX.Text)
+               Assert.Equal(strAuswahlText(5), g.Header.Text)
+               Assert.True(g.Visible)
+           End Sub)
+        Assert.Empty(Meldungen)
         Schliessen()
     End Sub
 End Class

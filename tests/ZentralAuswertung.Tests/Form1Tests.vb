@@ -7,10 +7,9 @@ Public Class Form1Tests
         Return If(c, f).Controls.Find(name, True)(0)
     End Function
 
-    Private Sub Menue(name As String, Optional items As ToolStripItemCollection = Nothing)
-        For Each i As ToolStripMenuItem In If(items, CType(Feld("ZAM_Menu"), MenuStrip).Items)
-            If i.Name = name Then i.PerformClick() Else Menue(name, i.DropDownItems)
-        Next
+    Private Sub Menue(name As String)
+        Dim alle = Function(m As ToolStripMenuItem) m.DropDownItems.Cast(Of ToolStripMenuItem).Prepend(m)
+        CType(Feld("ZAM_Menu"), MenuStrip).Items.Cast(Of ToolStripMenuItem).SelectMany(alle).First(Function(i) i.Name = name).PerformClick()
     End Sub
 
     Private Function Offen(typ As String) As Form
@@ -72,7 +71,7 @@ Public Class Form1Tests
     Public Sub Menue_oeffnet_die_Fenster()
         Starten()
         Dim ziele = {"BeständeToolStripMenuItem:Form3", "BestellungenToolStripMenuItem:Form9", "BestandsdatenToolStripMenuItem:FormN1",
-                     "WareneingangAusgangToolStripMenuItem:FormN2", "KassenbuchToolStripMenuItem:FormKassenbuch",
+                     "WareneingangAusgangToolStripMenuItem:FormN2", "KassenbuchToolStripMenuItem:FormKassenbuch", "GrafikToolStripMenuItem:Form5",
                      "BuchungenToolStripMenuItem:FormBuchungen", "MDFUEToolStripMenuItem:FormDFUE", "FunktionenToolStripMenuItem:FormFunktionen"}
         For Each z In ziele
             UI(Sub() Menue(z.Split(":"c)(0)))
@@ -80,7 +79,6 @@ Public Class Form1Tests
         Next
         UI(Sub()
                Menue("MKonfigurationToolStripMenuItem")
-               Menue("GrafikToolStripMenuItem")
                Menue("ExportToolStripMenuItem")
                Menue("DruckenToolStripMenuItem")
                Menue("MenüAnausToolStripMenuItem")
@@ -89,7 +87,6 @@ Public Class Form1Tests
                Assert.Equal(246, Feld("Panel1").Width)
            End Sub)
         Assert.Contains(Meldungen, Function(m) m.StartsWith("Dialog:Form4"))
-        Assert.Contains(Meldungen, Function(m) m.StartsWith("Dialog:Form5"))
         Assert.Contains(strGlobalText(1, 49), Meldungen)
         Assert.Contains(strGlobalText(1, 50), Meldungen)
         Assert.Same(Feld("DGrid1"), objGraphDataGrid)
@@ -114,9 +111,9 @@ Public Class Form1Tests
     <Fact>
     Public Sub Auswertung_gruppiert_nach_Filiale_und_nach_Monat()
         Starten()
-        Sql("INSERT INTO Abverk (BonNr, Filiale, Kasse, Datum, Menge, Gesamtpreis, Steuer, EKPreis, Vorgangsnummer) VALUES " &
-            "('A1','1',1,'2024-01-05 00:00:00',1,10,19,5,'V1'), ('A2','1',1,'2024-02-06 00:00:00',2,20,19,5,'V2'), ('A3','2',1,'2024-02-07 00:00:00',1,5,19,2,'V3')")
-        Dim summen = Function(zeile As Integer)
+        Sql("INSERT INTO Abverk (BonNr, Filiale, Kasse, Datum, Menge, Gesamtpreis, Steuer, EKPreis, Vorgangsnummer, Zahlart) VALUES " &
+            "('A1','1',1,'2024-01-05 00:00:00',1,10,19,5,'V1','BAR'), ('A2','1',1,'2024-02-06 00:00:00',2,20,19,5,'V2','RECH'), ('A3','2',1,'2024-02-07 00:00:00',1,5,19,2,'V3','BAR')")
+        Dim summen = Function()
                          Dim t = objDSet1.Tables("Abverk")
                          Return String.Join(" ", t.Rows.Cast(Of DataRow).OrderBy(Function(r) CStr(r(0))).Select(Function(r) CStr(r(0)) & "=" & CDbl(r(strGlobalText(1, 103)))))
                      End Function
@@ -124,13 +121,39 @@ Public Class Form1Tests
                bZAMDemo = False
                CType(Feld("ComboBox1"), ComboBox).SelectedIndex = 1
                CType(Feld("Button1"), Button).PerformClick()
-               Assert.Equal("1=30 2=5", summen(0))
+               Assert.Equal("1=30 2=5", summen())
+               ' Verkaufsweg "ohne Rechnung/Lieferschein" (Position 4) ist Fall 1 der Abfrage.
+               CType(Feld("ComboBox7"), ComboBox).SelectedIndex = 4
+               CType(Feld("Button1"), Button).PerformClick()
+               Assert.Equal("1=10 2=5", summen())
+               CType(Feld("ComboBox7"), ComboBox).SelectedIndex = 0
                CType(Feld("ComboBox1"), ComboBox).SelectedIndex = 8
                CType(Feld("Button1"), Button).PerformClick()
-               Assert.Equal("1=10 2=25", summen(0))
+               Assert.Equal("1=10 2=25", summen())
                bZAMDemo = True
            End Sub)
         Assert.Empty(Meldungen)
+        Schliessen()
+    End Sub
+
+    ' Top 50 (Button23) und Besucherstatistik (Button15) drucken über List & Label die Auswertung im Grid.
+    <Fact>
+    Public Sub Druckknoepfe_geben_das_Grid_an_List_und_Label()
+        Starten()
+        Sql("INSERT INTO Abverk (BonNr, Filiale, Kasse, Datum, ArtNr, Menge, Gesamtpreis, Steuer, EKPreis, Vorgangsnummer) VALUES ('A1','1',1,'2024-01-05 00:00:00','4711',1,10,19,5,'V1')")
+        UI(Sub()
+               bZAMDemo = False
+               CType(Feld("ComboBox1"), ComboBox).SelectedIndex = 14
+               CType(Feld("Button1"), Button).PerformClick()
+               bZAMDemo = True
+               For Each knopf In {"Button23_Click", "Button15_Click"}
+                   GetType(Form1).GetMethod(knopf, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
+               Next
+           End Sub)
+        Assert.Equal("4711", Drucken_Grafik.Grid_fuer_LuL(1, 0))
+        Assert.Equal(10.0, CDbl(Drucken_Grafik.Grid_fuer_LuL(1, 1)))
+        Assert.True(bManueller_BS_Klick)
+        Assert.Equal(2, Meldungen.Where(Function(m) m.StartsWith("Layoutdatei")).Count)
         Schliessen()
     End Sub
 

@@ -60,13 +60,13 @@ Public Class ImportTests
         Assert.Equal(2, Directory.GetFiles(strSicherungsPfad).Length)
         ' Die Auswertung (hinter der Demo-Sperre) zeigt die eingelesenen Zeilen, nach Filiale summiert.
         ImProgramm(Sub()
-                       bZAMDemo = False
-                       CType(f.Controls.Find("ComboBox1", True)(0), ComboBox).SelectedIndex = 1
-                       CType(f.Controls.Find("Button1", True)(0), Button).PerformClick()
-                       bZAMDemo = True
-                       Dim r = objDSet1.Tables("Abverk").Rows.Cast(Of DataRow).Single()
-                       Assert.Equal("12=5,49", r(0) & "=" & r(strGlobalText(1, 103)))
-                   End Sub)
+               bZAMDemo = False
+               CType(f.Controls.Find("ComboBox1", True)(0), ComboBox).SelectedIndex = 1
+               CType(f.Controls.Find("Button1", True)(0), Button).PerformClick()
+               bZAMDemo = True
+               Dim r = objDSet1.Tables("Abverk").Rows.Cast(Of DataRow).Single()
+               Assert.Equal("12=5,49", r(0) & "=" & r(strGlobalText(1, 103)))
+           End Sub)
         Schliessen()
     End Sub
 
@@ -77,9 +77,9 @@ Public Class ImportTests
             Datei("Abverk1.txt", ZeilenA)
             Datei("Buchung1.txt", ZeilenD)
             ImProgramm(Sub()
-                   Assert.Equal(1, f.DateienEinlesen("A", True))
-                   Assert.Equal(1, f.DateienEinlesen("D", True))
-               End Sub)
+                           Assert.Equal(1, f.DateienEinlesen("A", True))
+                           Assert.Equal(1, f.DateienEinlesen("D", True))
+                       End Sub)
         Next
         Assert.Equal(3, Anzahl("Abverk"))
         Assert.Equal(1, Anzahl("Buchungen"))
@@ -88,11 +88,17 @@ Public Class ImportTests
 
     <Fact>
     Public Sub Timer_liest_ein_und_schreibt_beide_Protokolle()
-        Starten(, "IETimer=" & Format(Now.AddMinutes(-1), "HH:mm") & vbLf & "IETImportKontrollDatei=1" & vbLf)
+        Starten(, "IETimer=" & Format(If(Now.AddMinutes(-1) < Today, Today, Now.AddMinutes(-1)), "HH:mm") & vbLf & "IETImportKontrollDatei=1" & vbLf)
         Datei("Abverk1.txt", ZeilenA)
         Dim start = G_IMPORTEXPORT_TIMER_START
         ImProgramm(Sub()
-               f.GetType().GetMethod("Timer3_Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
+               Dim tick = Sub() f.GetType().GetMethod("Timer3_Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
+               ' Vor der Startzeit tut der Tick nichts.
+               G_IMPORTEXPORT_TIMER_START = CStr(Now.AddHours(1))
+               tick()
+               Assert.Equal(0, Anzahl("Abverk"))
+               G_IMPORTEXPORT_TIMER_START = start
+               tick()
                Assert.Equal(CDate(start).AddDays(1), CDate(G_IMPORTEXPORT_TIMER_START))
            End Sub)
         Assert.Equal(3, Anzahl("Abverk"))
@@ -121,8 +127,7 @@ Public Class ImportTests
         ImProgramm(Sub()
                bFENVIRO = True
                Dim m = CType(f.Controls.Find("ZAM_Menu", True)(0), MenuStrip)
-               Assert.Equal("", String.Join(",", m.Items.Cast(Of ToolStripItem).Select(Function(i) i.Name & ":" & String.Join("/", CType(i, ToolStripMenuItem).DropDownItems.Cast(Of ToolStripItem).Select(Function(j) j.Name)))))
-               Dim fibu = CType(f.Controls.Find("ZAM_Menu", True)(0), MenuStrip).Items.Find("MFiBuExportToolStripMenuItem", True)(0)
+               Dim fibu = CType(m.Items("FunktionenToolStripMenuItem"), ToolStripMenuItem).DropDownItems("MFiBuExportToolStripMenuItem")
                fibu.PerformClick()
                Assert.Equal(4, Directory.GetFiles(sap).Length)
                fibu.PerformClick()
