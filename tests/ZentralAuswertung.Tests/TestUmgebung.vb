@@ -111,6 +111,8 @@ Public Module TestUmgebung
         Directory.SetCurrentDirectory(ordner)
         strDataPfad = ordner
         strCurrentPfad = ordner
+        ' Wie ein neuer Programmstart: INILesen setzt die Lizenzfelder nur, wenn ZAM.ini sie hat.
+        Array.Clear(strFreischalt, 0, strFreischalt.Length)
         UI(Sub()
                TextBoxLaden()
                INILesen()
