@@ -3,7 +3,8 @@
 ' Label, Display) as XYPlot (lines), Bar or Area, the header text, the legend (text, series
 ' labels, border), the axis texts and the X value labels with their rotation (a value given
 ' twice shows its first label). PropBag (a saved layout) is not read; group 0 always exists.
-' PrintChart prints the same drawing through a PrintDocument; SaveChartToFile writes the series
+' PrintChart prints the same drawing through a PrintDocument (without a printer it says so in a
+' message box); SaveChartToFile writes the series
 ' as XML.
 Imports System.ComponentModel
 Imports System.Drawing.Printing
@@ -67,7 +68,12 @@ Namespace C1.Win.C1Chart
             Using doc As New PrintDocument
                 doc.DocumentName = Header.Text
                 AddHandler doc.PrintPage, Sub(s, e) Zeichne(e.Graphics, If(scale = PrintScaleEnum.ScaleNone, New Rectangle(e.MarginBounds.Location, Size), e.MarginBounds))
-                doc.Print()
+                Try
+                    doc.Print()
+                Catch ex As InvalidPrinterException
+                    ' Ohne Drucker (etwa unter Xvfb) meldet es die Vorlage wie die Druckvorschau.
+                    MessageBox.Show(ex.Message, doc.DocumentName)
+                End Try
             End Using
         End Sub
 

@@ -43,8 +43,8 @@ Namespace C1.Win.C1TrueDBGrid
 
         Public ReadOnly Property Columns As New C1DataColumnCollection
         Public ReadOnly Property Splits As SplitCollection
-        Public ReadOnly Property SelectedRows As New SelectedRowCollection(Me)
-        Public ReadOnly Property SelectedCols As New SelectedColumnCollection(Me)
+        Public ReadOnly Property SelectedRows As New Auswahlliste(Of Integer)(Me)
+        Public ReadOnly Property SelectedCols As New Auswahlliste(Of C1DataColumn)(Me)
         Public ReadOnly Property PrintInfo As PrintInfo
         Public ReadOnly Property PreviewInfo As New PreviewInfo
         Public ReadOnly Property Images As New List(Of Image)
@@ -624,10 +624,11 @@ Namespace C1.Win.C1TrueDBGrid
         End Sub
     End Class
 
-    Public Class SelectedRowCollection
-        Implements IEnumerable(Of Integer)
+    ' SelectedRows (Zeilennummern) und SelectedCols (Spalten): Auswahl des Benutzers oder per Add.
+    Public Class Auswahlliste(Of T)
+        Implements IEnumerable(Of T)
         Private ReadOnly mGrid As C1TrueDBGrid
-        Friend ReadOnly Liste As New List(Of Integer)
+        Friend ReadOnly Liste As New List(Of T)
 
         Friend Sub New(g As C1TrueDBGrid)
             mGrid = g
@@ -639,8 +640,8 @@ Namespace C1.Win.C1TrueDBGrid
             End Get
         End Property
 
-        Public Sub Add(iZeile As Integer)
-            If Not Liste.Contains(iZeile) Then Liste.Add(iZeile)
+        Public Sub Add(wert As T)
+            If Not Liste.Contains(wert) Then Liste.Add(wert)
         End Sub
 
         Public Sub Clear()
@@ -648,40 +649,7 @@ Namespace C1.Win.C1TrueDBGrid
             mGrid.AuswahlAufheben()
         End Sub
 
-        Public Function GetEnumerator() As IEnumerator(Of Integer) Implements IEnumerable(Of Integer).GetEnumerator
-            Return Liste.GetEnumerator()
-        End Function
-
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Liste.GetEnumerator()
-        End Function
-    End Class
-
-    Public Class SelectedColumnCollection
-        Implements IEnumerable(Of C1DataColumn)
-        Private ReadOnly mGrid As C1TrueDBGrid
-        Friend ReadOnly Liste As New List(Of C1DataColumn)
-
-        Friend Sub New(g As C1TrueDBGrid)
-            mGrid = g
-        End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Liste.Count
-            End Get
-        End Property
-
-        Public Sub Add(c As C1DataColumn)
-            If Not Liste.Contains(c) Then Liste.Add(c)
-        End Sub
-
-        Public Sub Clear()
-            Liste.Clear()
-            mGrid.AuswahlAufheben()
-        End Sub
-
-        Public Function GetEnumerator() As IEnumerator(Of C1DataColumn) Implements IEnumerable(Of C1DataColumn).GetEnumerator
+        Public Function GetEnumerator() As IEnumerator(Of T) Implements IEnumerable(Of T).GetEnumerator
             Return Liste.GetEnumerator()
         End Function
 

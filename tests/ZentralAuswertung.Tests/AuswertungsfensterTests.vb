@@ -3,22 +3,23 @@ Imports System.Reflection
 ' Die Auswertungsfenster Form3 (Bestand), Form9 (Bestellungen), FormN1 (Bestandsdaten), FormN2 (WEWA),
 ' das Kassenbuch-Journal Form15 und die Grafik Form5, geöffnet wie im Programm über Form1s Menü.
 Public Class AuswertungsfensterTests
-    Private f As Form
+    Private haupt As Form1, f As Form
 
-    ' Menüpunkt in Form1, Tabelle, Feld für Filiale/Lagerort, Textfeld, Zahlfeld, Datumsfeld, Seitenkopf (5,n)
     Public Shared ReadOnly Fenster As New TheoryData(Of String) From {"Form3", "Form9", "FormN1", "FormN2"}
-    Private Shared ReadOnly Menue As New Dictionary(Of String, Func(Of Form1, ToolStripMenuItem)) From {
-        {"Form3", Function(h) h.BeständeToolStripMenuItem}, {"Form9", Function(h) h.BestellungenToolStripMenuItem},
-        {"FormN1", Function(h) h.BestandsdatenToolStripMenuItem}, {"FormN2", Function(h) h.WareneingangAusgangToolStripMenuItem},
-        {"Form15", Function(h) h.KassenbuchToolStripMenuItem}, {"Form5", Function(h) h.GrafikToolStripMenuItem}}
+    ' Je Fenster: Menüpunkt in Form1, Namensfeld, Zahlfeld, Seitenkopf (5,n), Tabelle, Vorlagendatei, Exportdatei.
+    Private Shared ReadOnly Art As New Dictionary(Of String, (Menue As Func(Of Form1, ToolStripMenuItem), Name As String, Zahl As String,
+        Kopf As Integer, Tabelle As String, Vorlage As String, Export As Func(Of String))) From {
+        {"Form3", (Function(h) h.BeständeToolStripMenuItem, "Bezeichnung", "aktBestand", 21, "Bestand", "B", Function() strBestExport)},
+        {"Form9", (Function(h) h.BestellungenToolStripMenuItem, "ArtBez", "Menge", 41, "Bestellungen", "E", Function() strBSExport)},
+        {"FormN1", (Function(h) h.BestandsdatenToolStripMenuItem, "Artikelbezeichnung", "Sollbestand", 62, "Bestandsdaten", "F", Function() strBDatenExport)},
+        {"FormN2", (Function(h) h.WareneingangAusgangToolStripMenuItem, "ArtBezeichnung", "Menge", 63, "WEWA", "G", Function() strWEExport)}}
 
     ' Fünf Zeilen je Tabelle: Filiale (Lagerort) 10/20/20/30/10, Name, Datum im März außer Zeile 3, Zahl 1..16.
     Private Shared Sub Testdaten()
         Dim z = {("10", "Apfel", "2024-03-01", 1), ("20", "Birne", "2024-03-02", 2), ("20", "Ananas", "2024-04-01", 4),
                  ("30", "Brot", "2024-03-03", 8), ("10", "Aprikose", "2024-03-04", 16)}
         For i = 0 To 4
-            Dim t = z(i)
-            Dim w = $"'{t.Item1}','A{i}','{t.Item2}','{t.Item3} 00:00:00',{t.Item4}"
+            Dim w = $"'{z(i).Item1}','A{i}','{z(i).Item2}','{z(i).Item3} 00:00:00',{z(i).Item4}"
             Sql($"INSERT INTO Bestand (Filiale, ArtNr, Bezeichnung, Datum, aktBestand, Warengruppe, EK) VALUES ({w},'WG{i Mod 2}',1)")
             Sql($"INSERT INTO Bestellungen (Filiale, Bestellungsnr, ArtBez, Bestelldatum, Menge, BestPos) VALUES ({w},1)")
             Sql($"INSERT INTO Bestandsdaten (Lagerort, ArtikelNr, Artikelbezeichnung, Datum, Sollbestand, Zaehler) VALUES ({w},'1')")
@@ -26,19 +27,21 @@ Public Class AuswertungsfensterTests
         Next
     End Sub
 
-    ' Startet das Hauptfenster wie das Programm und öffnet das Fenster über dessen Menüpunkt.
-    Private haupt As Form1
-
+    ' Startet das Hauptfenster wie das Programm (Demo) und öffnet das Fenster über dessen Menüpunkt.
     Private Sub Oeffnen(fenster As String, Optional iniZeile As String = "")
         Datenordner()
-        If iniZeile <> "" Then File.AppendAllText(strDataPfad & "ZAM.ini", iniZeile & vbCrLf)
+        File.AppendAllText(strDataPfad & "ZAM.ini", iniZeile & vbCrLf)
         Testdaten()
         UI(Sub()
                haupt = New Form1
                haupt.Show()
-               Menue(fenster)(haupt).PerformClick()
-               f = Application.OpenForms.Cast(Of Form).Last(Function(o) o.GetType().Name = fenster)
+               If Art.ContainsKey(fenster) Then Menueklick(fenster)
            End Sub)
+    End Sub
+
+    Private Sub Menueklick(fenster As String)
+        Art(fenster).Menue(haupt).PerformClick()
+        f = Application.OpenForms.Cast(Of Form).Last(Function(o) o.GetType().Name = fenster)
     End Sub
 
     Private Sub Schliessen()
@@ -48,6 +51,10 @@ Public Class AuswertungsfensterTests
                    o.Close()
                Next
            End Sub)
+    End Sub
+
+    Private Shared Sub Maus(d As DataGridView, was As String, e As EventArgs)
+        GetType(DataGridView).GetMethod(was, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(d, {e})
     End Sub
 
     Private Function Feld(Of T As Control)(name As String) As T
@@ -64,15 +71,14 @@ Public Class AuswertungsfensterTests
         End Get
     End Property
 
-    ' Auswertung über Filiale/Lagerort-Liste 10;20, März 2024 und Namen "A*" (= oder <>).
-    Private Sub Auswerten(Optional nicht As Boolean = False)
-        Dim name = {"Bezeichnung", "ArtBez", "Artikelbezeichnung", "ArtBezeichnung"}
+    ' Auswertung über Filiale/Lagerort-Liste 10;20, März 2024 und den Namen (= oder <>).
+    Private Sub Auswerten(Optional nicht As Boolean = False, Optional name As String = "A*")
         Feld(Of TextBox)("TextBox9").Text = "10;20"
         Feld(Of TextBox)("TextBox6").Text = "01.03.2024"
         Feld(Of TextBox)("TextBox5").Text = "31.03.2024"
         Dim c5 = Feld(Of ComboBox)("ComboBox5")
-        c5.SelectedIndex = name.Select(Function(n) c5.Items.IndexOf(n)).Max()
-        Feld(Of TextBox)("TextBox15").Text = "A*"
+        c5.SelectedIndex = c5.Items.IndexOf(Art(f.GetType().Name).Name)
+        Feld(Of TextBox)("TextBox15").Text = name
         Feld(Of CheckBox)("CheckBox1").Checked = nicht
         Feld(Of Button)("Button4").PerformClick()
     End Sub
@@ -80,7 +86,7 @@ Public Class AuswertungsfensterTests
     <Theory, MemberData(NameOf(Fenster))>
     Public Sub Auswertung_mit_Filter_Summen_und_Formaten(fenster As String)
         Oeffnen(fenster)
-        Dim zahl = New Dictionary(Of String, String) From {{"Form3", "aktBestand"}, {"Form9", "Menge"}, {"FormN1", "Sollbestand"}, {"FormN2", "Menge"}}(fenster)
+        Dim zahl = Art(fenster).Zahl
         UI(Sub()
                Auswerten()
                Assert.Equal(strGlobalText(5, 40), Assert.Single(Meldungen))
@@ -93,6 +99,8 @@ Public Class AuswertungsfensterTests
                Auswerten(nicht:=True)
                Assert.Equal(1, Grid.Splits(0).Rows.Count)
                Assert.Equal(Format(2.0, "Standard"), Grid.Columns(zahl).CellText(0))
+               Auswerten(name:="Apf*;Bi*")
+               Assert.Equal(Format(3.0, "#,0.00"), Grid.Columns(zahl).FooterText)
                Assert.True(f.Enabled)
            End Sub)
         Assert.Single(Meldungen)
@@ -102,15 +110,14 @@ Public Class AuswertungsfensterTests
     <Theory, MemberData(NameOf(Fenster))>
     Public Sub Export_schreibt_Kopfzeile_und_Zeilen(fenster As String)
         Oeffnen(fenster)
-        Dim datei = "", kopf = ""
+        Dim kopf = ""
         UI(Sub()
                bZAMDemo = False
                Auswerten()
                Klick("ExportToolStripMenuItem")
-               datei = New Dictionary(Of String, String) From {{"Form3", strBestExport}, {"Form9", strBSExport}, {"FormN1", strBDatenExport}, {"FormN2", strWEExport}}(fenster)
                kopf = String.Join(";", Grid.Columns.Select(Function(c) c.Caption))
            End Sub)
-        Dim z = File.ReadAllLines(strDataPfad & Path.GetFileName(datei.Replace("\", "/")), Text.Encoding.Default)
+        Dim z = File.ReadAllLines(strDataPfad & Path.GetFileName(Art(fenster).Export().Replace("\", "/")), Text.Encoding.Default)
         Assert.Equal(3, z.Length)
         Assert.Equal(kopf, z(0))
         Assert.Matches("^10;.*;Apfel;|;Apfel;|;Aprikose;", z(1) & z(2))
@@ -121,7 +128,7 @@ Public Class AuswertungsfensterTests
     <Theory, MemberData(NameOf(Fenster))>
     Public Sub Druckvorschau_mit_Seitenkopf(fenster As String)
         Oeffnen(fenster)
-        Dim kopf = New Dictionary(Of String, Integer) From {{"Form3", 21}, {"Form9", 41}, {"FormN1", 62}, {"FormN2", 63}}(fenster)
+        Dim kopf = Art(fenster).Kopf
         UI(Sub()
                bZAMDemo = False
                Auswerten()
@@ -158,11 +165,10 @@ Public Class AuswertungsfensterTests
                Assert.Equal("A*", Feld(Of TextBox)("TextBox15").Text)
                Assert.True(Feld(Of CheckBox)("CheckBox1").Checked)
                Assert.Equal(3, Feld(Of ComboBox)("ComboBox5").SelectedIndex)
-               Menue(fenster)(haupt).PerformClick()
-               f = Application.OpenForms.Cast(Of Form).Last(Function(o) o.GetType().Name = fenster)
+               Menueklick(fenster)
                Assert.Equal("Meine", Feld(Of ComboBox)("ComboBox6").Items(2))
            End Sub)
-        Assert.True(File.Exists(strVorlagenVerzeichnis & {"B", "E", "F", "G"}(Array.IndexOf({"Form3", "Form9", "FormN1", "FormN2"}, fenster)) & "Konfig2.ini"))
+        Assert.True(File.Exists(strVorlagenVerzeichnis & Art(fenster).Vorlage & "Konfig2.ini"))
         Assert.Empty(Meldungen)
         Schliessen()
     End Sub
@@ -177,8 +183,7 @@ Public Class AuswertungsfensterTests
                Meldungen.Clear()
                Klick("DruckenToolStripMenuItem")
            End Sub)
-        Dim tabelle = New Dictionary(Of String, String) From {{"Form3", "Bestand"}, {"Form9", "Bestellungen"}, {"FormN1", "Bestandsdaten"}, {"FormN2", "WEWA"}}(fenster)
-        Assert.Matches("^Dialog:\w+:" & tabelle & "$", Assert.Single(Meldungen))
+        Assert.Matches("^Dialog:\w+:" & Art(fenster).Tabelle & "$", Assert.Single(Meldungen))
         Schliessen()
     End Sub
 
@@ -213,9 +218,8 @@ Public Class AuswertungsfensterTests
                Dim raster = Grid.Controls.OfType(Of DataGridView).First(Function(d) d.DataSource IsNot Nothing)
                ' Wie der Benutzer: Klick auf den Zeilenkopf der zweiten Zeile markiert die ganze Zeile.
                Dim r = raster.GetCellDisplayRectangle(-1, 1, False)
-               For Each m In {"OnMouseDown", "OnMouseUp"}
-                   GetType(DataGridView).GetMethod(m, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(raster, {New MouseEventArgs(MouseButtons.Left, 1, r.X + 3, r.Y + 3, 0)})
-               Next
+               Maus(raster, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, r.X + 3, r.Y + 3, 0))
+               Maus(raster, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, r.X + 3, r.Y + 3, 0))
                kopieren.PerformClick()
                Dim zeilen = Clipboard.GetText().Split({vbCrLf}, StringSplitOptions.None)
                Assert.StartsWith("Filiale" & vbTab & "ArtNr" & vbTab & "Bezeichnung" & vbTab, zeilen(0))
@@ -268,18 +272,15 @@ Public Class AuswertungsfensterTests
 
     <Fact>
     Public Sub Form15_Journal_fuer_Filiale_und_Tag()
-        Datenordner()
+        Oeffnen("Form15")
         Sql("INSERT INTO Abverk (BonNr, Filiale, Kasse, Datum, Uhrzeit, ArtBez, Gesamtpreis, Menge, Einzelpreis, Nachlass) VALUES " &
             "('1','10',1,'2024-03-01 00:00:00','1899-12-30 10:15:00','Brot',7.5,1,7.5,0), ('2','10',1,'2024-03-01 00:00:00','1899-12-30 11:00:00','Apfel',2.5,1,2.5,0)," &
             "('3','20',1,'2024-03-01 00:00:00',NULL,'X',100,1,100,0), ('4','10',1,'2024-03-02 00:00:00',NULL,'Y',50,1,50,0)")
         Sql("INSERT INTO Buchungen (Filiale, Kasse, Datum, KaBuNr, BarBetrag, UnBarBetrag) VALUES ('10',1,'2024-03-01 00:00:00',1,20,5), ('10',1,'2024-03-01 00:00:00',2,10,0), ('10',1,'2024-03-02 00:00:00',3,99,99)")
         Sql("INSERT INTO Kassenbuecher (Filiale, Kasse, Datum, Buchungstext, IdentPKey, Endbestand) VALUES ('10',1,'2024-03-01 00:00:00','Abschluss',1,300), ('10',1,'2024-03-02 00:00:00','Abschluss',2,400)")
         UI(Sub()
-               haupt = New Form1
-               haupt.Show()
                haupt.KassenbuchToolStripMenuItem.PerformClick()
-               Dim liste = Application.OpenForms.OfType(Of FormKassenbuch).Last().DataGridView1
-               GetType(DataGridView).GetMethod("OnCellDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(liste, {New DataGridViewCellEventArgs(0, 0)})
+               Maus(Application.OpenForms.OfType(Of FormKassenbuch).Last().DataGridView1, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, 0))
                Dim j = Application.OpenForms.OfType(Of Form15).Last()
                Assert.Equal(4, j.KBJ_Grid1.Rows.Count)
                Assert.Equal("Brot|7,50", zeile(j.KBJ_Grid1, 1, 8, 12))
@@ -287,9 +288,8 @@ Public Class AuswertungsfensterTests
                Assert.Equal(strGlobalText(11, 43) & "|30,00|5,00", zeile(j.KBJ_Grid2, 3, 1, 6, 7))
                Assert.Equal("Abschluss|300,00", zeile(j.KBJ_Grid3, 1, 4, 5))
                Assert.Equal(strGlobalText(11, 49) & "|300,00", zeile(j.KBJ_Grid3, 2, 1, 5))
-               Dim kopf = j.KBJ_Grid1.Controls.OfType(Of DataGridView).First()
-               GetType(DataGridView).GetMethod("OnColumnHeaderMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(kopf,
-                   {New DataGridViewCellMouseEventArgs(12, -1, 3, 3, New MouseEventArgs(MouseButtons.Left, 1, 3, 3, 0))})
+               Maus(j.KBJ_Grid1.Controls.OfType(Of DataGridView).First(), "OnColumnHeaderMouseClick",
+                    New DataGridViewCellMouseEventArgs(12, -1, 3, 3, New MouseEventArgs(MouseButtons.Left, 1, 3, 3, 0)))
                Assert.Equal("Apfel|Brot|" & strGlobalText(11, 52), String.Join("|", {1, 2}.Select(Function(z) j.KBJ_Grid1(z, 8)).Concat({j.KBJ_Grid1(3, 1)})))
                Assert.Equal(4, j.KBJ_Grid1.Rows.Count)
            End Sub)
@@ -300,13 +300,10 @@ Public Class AuswertungsfensterTests
     ' Grafik zur Auswertung von Form1 (nach Filiale gruppiert), als Linie (GrafikTyp=0) und als Balken (2).
     <Theory, InlineData("0", C1.Win.C1Chart.Chart2DTypeEnum.XYPlot), InlineData("2", C1.Win.C1Chart.Chart2DTypeEnum.Bar)>
     Public Sub Form5_Grafik_der_Auswertung(typ As String, art As C1.Win.C1Chart.Chart2DTypeEnum)
-        Datenordner()
-        File.AppendAllText(strDataPfad & "ZAM.ini", "GrafikTyp=" & typ & vbCrLf)
+        Oeffnen("Form5", "GrafikTyp=" & typ)
         Sql("INSERT INTO Abverk (BonNr, Filiale, Kasse, Datum, Menge, Gesamtpreis, Steuer, EKPreis, Vorgangsnummer) VALUES " &
             "('A1','1',1,'2024-01-05 00:00:00',1,10,19,5,'V1'), ('A2','1',1,'2024-02-06 00:00:00',2,20,19,5,'V2'), ('A3','2',1,'2024-02-07 00:00:00',1,5,19,2,'V3')")
         UI(Sub()
-               haupt = New Form1
-               haupt.Show()
                bZAMDemo = False
                haupt.ComboBox1.SelectedIndex = 1
                haupt.Button1.PerformClick()
