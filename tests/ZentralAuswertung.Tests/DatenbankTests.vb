@@ -92,7 +92,6 @@ Public Class DatenbankTests
         Dim feld = Function(name As String) f.Controls.Find(name, True)(0)
         Antworten.Enqueue(MsgBoxResult.Yes)
         UI(Sub()
-               Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE") ' wie SetzeLokal beim Start
                f = New Form1
                f.Show()
                bZAMDemo = False

@@ -33,14 +33,6 @@ Public Class ImportTests
            End Sub)
     End Sub
 
-    ' Auf dem Fenster-Thread mit der Kultur, die Form1_Load dort setzt; UI() bringt die des Aufrufers mit.
-    Private Sub ImProgramm(a As Action)
-        UI(Sub()
-               Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(str_Aktuell_verwendete_Culture)
-               a()
-           End Sub)
-    End Sub
-
     Private Sub Schliessen()
         UI(Sub() f.Close())
     End Sub
@@ -59,7 +51,7 @@ Public Class ImportTests
         Assert.Equal(2, Directory.GetFiles(ordner & "Import").Length)
         Assert.Equal(2, Directory.GetFiles(strSicherungsPfad).Length)
         ' Die Auswertung (hinter der Demo-Sperre) zeigt die eingelesenen Zeilen, nach Filiale summiert.
-        ImProgramm(Sub()
+        UI(Sub()
                bZAMDemo = False
                CType(f.Controls.Find("ComboBox1", True)(0), ComboBox).SelectedIndex = 1
                CType(f.Controls.Find("Button1", True)(0), Button).PerformClick()
@@ -76,7 +68,7 @@ Public Class ImportTests
         For i = 1 To 2
             Datei("Abverk1.txt", ZeilenA)
             Datei("Buchung1.txt", ZeilenD)
-            ImProgramm(Sub()
+            UI(Sub()
                            Assert.Equal(1, f.DateienEinlesen("A", True))
                            Assert.Equal(1, f.DateienEinlesen("D", True))
                        End Sub)
@@ -91,7 +83,7 @@ Public Class ImportTests
         Starten(, "IETimer=" & Format(If(Now.AddMinutes(-1) < Today, Today, Now.AddMinutes(-1)), "HH:mm") & vbLf & "IETImportKontrollDatei=1" & vbLf)
         Datei("Abverk1.txt", ZeilenA)
         Dim start = G_IMPORTEXPORT_TIMER_START
-        ImProgramm(Sub()
+        UI(Sub()
                Dim tick = Sub() f.GetType().GetMethod("Timer3_Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
                ' Vor der Startzeit tut der Tick nichts.
                G_IMPORTEXPORT_TIMER_START = CStr(Now.AddHours(1))
@@ -124,7 +116,7 @@ Public Class ImportTests
         strSAPABExport = sap & "Abverkauf.txt" : strSAPBUExport = sap & "Buchung.txt"
         strSAPBSExport = sap & "Bestell.csv" : strSAPWEExport = sap & "WarenE.txt"
         Meldungen.Clear()
-        ImProgramm(Sub()
+        UI(Sub()
                bFENVIRO = True
                Dim m = CType(f.Controls.Find("ZAM_Menu", True)(0), MenuStrip)
                Dim fibu = CType(m.Items("FunktionenToolStripMenuItem"), ToolStripMenuItem).DropDownItems("MFiBuExportToolStripMenuItem")
