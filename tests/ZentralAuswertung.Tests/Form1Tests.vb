@@ -117,11 +117,14 @@ Public Class Form1Tests
                          Dim t = objDSet1.Tables("Abverk")
                          Return String.Join(" ", t.Rows.Cast(Of DataRow).OrderBy(Function(r) CStr(r(0))).Select(Function(r) CStr(r(0)) & "=" & CDbl(r(strGlobalText(1, 103)))))
                      End Function
+        Dim kopf = ""
         UI(Sub()
                bZAMDemo = False
                CType(Feld("ComboBox1"), ComboBox).SelectedIndex = 1
                CType(Feld("Button1"), Button).PerformClick()
                Assert.Equal("1=30 2=5", summen())
+               Menue("ExportToolStripMenuItem")
+               kopf = String.Join(strGridExportTrennzeichen, CType(Feld("DGrid1"), C1.Win.C1TrueDBGrid.C1TrueDBGrid).Columns.Select(Function(c) c.Caption))
                ' Verkaufsweg "ohne Rechnung/Lieferschein" (Position 4) ist Fall 1 der Abfrage.
                CType(Feld("ComboBox7"), ComboBox).SelectedIndex = 4
                CType(Feld("Button1"), Button).PerformClick()
@@ -133,6 +136,10 @@ Public Class Form1Tests
                bZAMDemo = True
            End Sub)
         Assert.Empty(Meldungen)
+        ' Export: Kopfzeile und Zeilen mit dem Trennzeichen aus ZAM.ini.
+        Dim z = File.ReadAllLines(strDataPfad & Path.GetFileName(strABExport.Replace("\", "/")), Text.Encoding.Default)
+        Assert.Equal(3, z.Length)
+        Assert.Equal(kopf, z(0))
         Schliessen()
     End Sub
 
