@@ -239,7 +239,7 @@ Partial Public Class Form1
         ' A server path ending in / or \ gets the file name appended directly. A path containing /
         ' is joined with /, and any other path with \. For example, \\srv\share becomes
         ' \\srv\share\AutoImport.ok.
-        If Mid(strHauptServer, Len(strHauptServer), 1) = "/" Or Mid(strHauptServer, Len(strHauptServer), 1) = "\" Then
+        If Strings.Right(strHauptServer, 1) = "/" Or Strings.Right(strHauptServer, 1) = "\" Then
             strImportKontrollDateiName = strHauptServer + "AutoImport" + ".ok"
         ElseIf InStr(strHauptServer, "/", CompareMethod.Text) > 0 Then
             strImportKontrollDateiName = strHauptServer + "/AutoImport" + ".ok"

@@ -196,22 +196,6 @@ Partial Public Class Form1
         F.Show()
     End Sub
 
-    ' Buchungen, DFÜ and Funktionen are windows of other programs; here they open empty.
-    Private Sub BuchungenToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BuchungenToolStripMenuItem.Click
-        Dim F As New FormBuchungen
-        F.Show()
-    End Sub
-
-    Private Sub MDFUEToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MDFUEToolStripMenuItem.Click
-        Dim F As New FormDFUE
-        F.Show()
-    End Sub
-
-    Private Sub FunktionenToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FunktionenToolStripMenuItem.Click
-        Dim F As New FormFunktionen
-        F.Show()
-    End Sub
-
     ' Only the GARREZA type (bFENVIRO) has an export body in this program.
     Private Sub MFiBuExportToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MFiBuExportToolStripMenuItem.Click
         If bFENVIRO Then SAP_Export("A")

@@ -77,6 +77,14 @@ Partial Public Class Form1
             lBytes = lBytes + G_lImportMB
         Next
         strProtokoll = strProtokoll & strImportMeldung
+        ' The type with the FiBu export (bFENVIRO) exports after the import; SAP_Export writes its
+        ' result into strAutoImportText instead of a message box.
+        If bFENVIRO Then
+            bImportAutomatik = True
+            SAP_Export("A")
+            bImportAutomatik = False
+            strProtokoll = strProtokoll & strAutoImportText & vbCrLf
+        End If
         If Not Ischnull(G_strIETNachsicherung) Then strProtokoll = strProtokoll & "Nachsicherung " & G_strIETNachsicherung & ": " & DBSicherung(G_strIETNachsicherung) & vbCrLf
 
         strErgebnis = lAnzahl & " " & strGlobalText(1, 198) & " - " & MBImportFormat(lBytes)

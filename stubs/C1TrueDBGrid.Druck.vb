@@ -13,7 +13,7 @@ Namespace C1.Win.C1TrueDBGrid
         End Enum
 
         Private ReadOnly mGrid As C1TrueDBGrid
-        Private mSeite As PageSettings
+        Private mSeite As Seiteneinstellungen
         Public Property PageHeader As String = ""
         Public Property PageFooter As String = ""
         Public Property RepeatColumnHeaders As Boolean
@@ -31,12 +31,12 @@ Namespace C1.Win.C1TrueDBGrid
             mGrid = g
         End Sub
 
-        Public Property PageSettings As PageSettings
+        Public Property PageSettings As Seiteneinstellungen
             Get
-                If mSeite Is Nothing Then mSeite = New PageSettings
+                If mSeite Is Nothing Then mSeite = New Seiteneinstellungen
                 Return mSeite
             End Get
-            Set(value As PageSettings)
+            Set(value As Seiteneinstellungen)
                 mSeite = value
             End Set
         End Property
@@ -44,10 +44,7 @@ Namespace C1.Win.C1TrueDBGrid
         Public Sub PrintPreview()
             Using doc As New Vorschaudokument
                 doc.DocumentName = mGrid.FindForm()?.Text
-                Try
-                    doc.Querformat = PageSettings.Landscape
-                Catch ex As InvalidPrinterException
-                End Try
+                doc.Querformat = PageSettings.Landscape
                 AddHandler doc.BeginPrint, AddressOf Beginnen
                 AddHandler doc.PrintPage, AddressOf SeiteDrucken
                 doc.Vorschau()
@@ -160,6 +157,13 @@ Namespace C1.Win.C1TrueDBGrid
             End Using
             Return y + h
         End Function
+    End Class
+
+    ' Mono reads PageSettings.Landscape only with an installed printer; the grid keeps the
+    ' orientation the program sets.
+    Public Class Seiteneinstellungen
+        Inherits PageSettings
+        Public Shadows Property Landscape As Boolean
     End Class
 
 End Namespace

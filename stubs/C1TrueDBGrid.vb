@@ -172,6 +172,29 @@ Namespace C1.Win.C1TrueDBGrid
             End Set
         End Property
 
+        ' Zugriffe der List-&-Label-Drucke (spaet gebunden): Zeilenzahl der Ansicht,
+        ' aktuelle Zeile und Zellwert (Zeile, Spalte).
+        Public ReadOnly Property RowCount As Integer
+            Get
+                Return Splits(0).Rows.Count
+            End Get
+        End Property
+
+        Public Property Row As Integer
+            Get
+                Return If(Raster.CurrentCell Is Nothing, 0, Raster.CurrentCell.RowIndex)
+            End Get
+            Set(value As Integer)
+                If value >= 0 AndAlso value < Raster.Rows.Count AndAlso Raster.Columns.Count > 0 Then Raster.CurrentCell = Raster.Rows(value).Cells(0)
+            End Set
+        End Property
+
+        Default Public ReadOnly Property Item(iZeile As Integer, iSpalte As Integer) As Object
+            Get
+                Return Columns(iSpalte).CellValue(iZeile)
+            End Get
+        End Property
+
         ' Nimmt alle Spalten und die Bindung weg.
         Public Sub ClearFields()
             ZeilenLeeren()

@@ -129,6 +129,12 @@ Public Class AuswertungsfensterTests
     Public Sub Druckvorschau_mit_Seitenkopf(fenster As String)
         Oeffnen(fenster)
         Dim kopf = Art(fenster).Kopf
+        ' Mehr als 5 Spalten: die Seiten der Vorschau sind im Querformat.
+        Dim seite As Drawing.Image = Nothing
+        BeiDialog = Function(d)
+                        seite = d.Controls.OfType(Of FlowLayoutPanel).Single().Controls.OfType(Of PictureBox).First().Image
+                        Return False
+                    End Function
         UI(Sub()
                bZAMDemo = False
                Auswerten()
@@ -137,6 +143,7 @@ Public Class AuswertungsfensterTests
                Assert.StartsWith(strGlobalText(5, kopf) & " ", Grid.PrintInfo.PageHeader)
                Assert.EndsWith(strAuswahlText(5), Grid.PrintInfo.PageHeader)
            End Sub)
+        Assert.True(seite.Width > seite.Height)
         Assert.Matches("^Dialog:\w+:" & f.Text & "$", Assert.Single(Meldungen))
         Schliessen()
     End Sub

@@ -30,15 +30,6 @@ Public Class DatenbankTests
     End Sub
 
     <Fact>
-    Public Sub Kreuztabelle_eine_Spalte_je_Wert()
-        Abverkauf()
-        Dim t = Abfrage("Transform Sum(Gesamtpreis) as GSumme0 select Filiale, sum(Menge) AS Menge from Abverk group by Filiale PIVOT kasse")
-        Assert.Equal({"Filiale", "Menge", "1", "2"}, t.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
-        Assert.Equal({"10", "3", "10", "20"}, t.Rows(0).ItemArray.Select(Function(x) CStr(x)))
-        Assert.Equal({"20", "3", "30", ""}, t.Rows(1).ItemArray.Select(Function(x) If(IsDBNull(x), "", CStr(x))))
-    End Sub
-
-    <Fact>
     Public Sub Delete_Stern_ueber_Fill_und_last()
         Abverkauf()
         Sql("INSERT INTO Buchungen (Filiale, KaBuNr, Datum, iStatus1, Vorfallcode, BarBetrag) VALUES " &

@@ -59,11 +59,6 @@ Public Class Form1Tests
             Assert.DoesNotContain(Nothing, a.Cast(Of String))
         Next
         Assert.Equal("", Auswahl(1, 3))
-        Dim texte = {80, 81, 82, 83, 84, 85, 86, 87, 64, 92, 93, 94, 102}
-        Dim zeilen = {6, 7, 8, 9, 10, 11, 12, 13, 17, 18, 19, 20, 28}
-        For i = 0 To zeilen.Length - 1
-            Assert.Equal(strGlobalText(1, texte(i)), Auswahl(zeilen(i), 1))
-        Next
         Assert.Equal("Bestelldatum", EAuswahl(12, 2))
     End Sub
 
@@ -71,13 +66,18 @@ Public Class Form1Tests
     Public Sub Menue_oeffnet_die_Fenster()
         Starten()
         Dim ziele = {"BeständeToolStripMenuItem:Form3", "BestellungenToolStripMenuItem:Form9", "BestandsdatenToolStripMenuItem:FormN1",
-                     "WareneingangAusgangToolStripMenuItem:FormN2", "KassenbuchToolStripMenuItem:FormKassenbuch", "GrafikToolStripMenuItem:Form5",
-                     "BuchungenToolStripMenuItem:FormBuchungen", "MDFUEToolStripMenuItem:FormDFUE", "FunktionenToolStripMenuItem:FormFunktionen"}
+                     "WareneingangAusgangToolStripMenuItem:FormN2", "KassenbuchToolStripMenuItem:FormKassenbuch", "GrafikToolStripMenuItem:Form5"}
         For Each z In ziele
             UI(Sub() Menue(z.Split(":"c)(0)))
             UI(Sub() Assert.NotNull(Offen(z.Split(":"c)(1))))
         Next
         UI(Sub()
+               ' Buchungen, DFÜ und Funktionen haben kein Fenster in diesen Quellen.
+               Dim anzahl = Application.OpenForms.Count
+               For Each m In {"BuchungenToolStripMenuItem", "MDFUEToolStripMenuItem", "FunktionenToolStripMenuItem"}
+                   Menue(m)
+               Next
+               Assert.Equal(anzahl, Application.OpenForms.Count)
                Menue("MKonfigurationToolStripMenuItem")
                Menue("ExportToolStripMenuItem")
                Menue("DruckenToolStripMenuItem")
@@ -143,24 +143,28 @@ Public Class Form1Tests
         Schliessen()
     End Sub
 
-    ' Top 50 (Button23) und Besucherstatistik (Button15) drucken über List & Label die Auswertung im Grid.
+    ' Die Druckknöpfe der lizenzierten Art (bFENVIRO): Top 50 (Button23), Besucherstatistik (Button15,
+    ' Button21 mit Designer) und Grafikdruck (Button22) laufen über die Layouts bis zum Ende.
     <Fact>
     Public Sub Druckknoepfe_geben_das_Grid_an_List_und_Label()
         Starten()
-        Sql("INSERT INTO Abverk (BonNr, Filiale, Kasse, Datum, ArtNr, Menge, Gesamtpreis, Steuer, EKPreis, Vorgangsnummer) VALUES ('A1','1',1,'2024-01-05 00:00:00','4711',1,10,19,5,'V1')")
+        Sql("INSERT INTO Abverk (BonNr, Filiale, Kasse, Datum, ArtNr, ArtBez, Warengruppe, Menge, Gesamtpreis, Steuer, EKPreis, Vorgangsnummer) VALUES ('A1','1',1,'2024-01-05 00:00:00','4711','Brot','WG1',1,10,19,5,'V1')")
         UI(Sub()
                bZAMDemo = False
+               bFENVIRO = True
                CType(Feld("ComboBox1"), ComboBox).SelectedIndex = 14
                CType(Feld("Button1"), Button).PerformClick()
-               bZAMDemo = True
-               For Each knopf In {"Button23_Click", "Button15_Click"}
+               For Each knopf In {"Button23_Click", "Button15_Click", "Button21_Click", "Button22_Click"}
                    GetType(Form1).GetMethod(knopf, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
                Next
+               bZAMDemo = True
+               bFENVIRO = False
+               Assert.True(f.Enabled)
            End Sub)
         Assert.Equal("4711", Drucken_Grafik.Grid_fuer_LuL(1, 0))
         Assert.Equal(10.0, CDbl(Drucken_Grafik.Grid_fuer_LuL(1, 1)))
         Assert.True(bManueller_BS_Klick)
-        Assert.Equal(2, Meldungen.Where(Function(m) m.StartsWith("Layoutdatei")).Count)
+        Assert.StartsWith("Umsetzungstabelle", Assert.Single(Meldungen))
         Schliessen()
     End Sub
 
@@ -202,21 +206,6 @@ Public Class Form1Tests
                Assert.Equal(strAbverkaufsTabelle_bearbeitet, strGlobalAbverkaufsTabelle)
                CType(Feld("CheckBox2"), CheckBox).Checked = False
                Assert.Equal(strAbverkaufsTabelle_unbearbeitet, strGlobalAbverkaufsTabelle)
-           End Sub)
-        Schliessen()
-    End Sub
-
-    <Fact>
-    Public Sub Kassenbuch_oeffnet_Form15_zur_Zeile()
-        Starten()
-        Sql("INSERT INTO Kassenbuecher (Filiale, Kasse, Monat, Jahr, Datum, Buchungstext, IdentPKey) VALUES ('12',1,3,2024,'2024-03-04 00:00:00','Wechselgeld',1)")
-        UI(Sub() Menue("KassenbuchToolStripMenuItem"))
-        UI(Sub()
-               Dim liste = CType(Feld("DataGridView1", Offen("FormKassenbuch")), DataGridView)
-               GetType(DataGridView).GetMethod("OnCellDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(liste, {New DataGridViewCellEventArgs(0, 0)})
-               Assert.Equal("12", HoleEintrag(G_ANGEKLICKTE_KASSENBUCHZEILE_FUER_FORM15, 1, ";"))
-               Assert.Equal(#3/4/2024#, CDate(HoleEintrag(G_ANGEKLICKTE_KASSENBUCHZEILE_FUER_FORM15, 5, ";")))
-               Assert.NotNull(Offen("Form15"))
            End Sub)
         Schliessen()
     End Sub

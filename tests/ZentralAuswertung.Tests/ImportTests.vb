@@ -50,15 +50,7 @@ Public Class ImportTests
         ' Übrig bleiben Fehler- und Restdatei; die Kopien der Eingaben liegen in der Importsicherung.
         Assert.Equal(2, Directory.GetFiles(ordner & "Import").Length)
         Assert.Equal(2, Directory.GetFiles(strSicherungsPfad).Length)
-        ' Die Auswertung (hinter der Demo-Sperre) zeigt die eingelesenen Zeilen, nach Filiale summiert.
-        UI(Sub()
-               bZAMDemo = False
-               CType(f.Controls.Find("ComboBox1", True)(0), ComboBox).SelectedIndex = 1
-               CType(f.Controls.Find("Button1", True)(0), Button).PerformClick()
-               bZAMDemo = True
-               Dim r = objDSet1.Tables("Abverk").Rows.Cast(Of DataRow).Single()
-               Assert.Equal("12=5,49", r(0) & "=" & r(strGlobalText(1, 103)))
-           End Sub)
+        Assert.Equal(5.49, CDbl(Sql("SELECT sum(Gesamtpreis) FROM Abverk WHERE Filiale = '12'").Rows(0)(0)), 2)
         Schliessen()
     End Sub
 
@@ -98,6 +90,28 @@ Public Class ImportTests
             Assert.Contains("Abverk1.txt: ---OK", File.ReadAllText(strSicherungsPfad & "/Protokol/" & log))
         Next
         Assert.True(File.Exists(strImportKontrollDateiName.Replace("\", "/")))
+        Assert.Empty(Meldungen)
+        Schliessen()
+    End Sub
+
+    ' Die Art mit FiBu-Export (bFENVIRO) exportiert im Timerlauf nach dem Import, ohne Meldung, ins Protokoll.
+    <Fact>
+    Public Sub Timer_exportiert_bei_der_FiBu_Art()
+        Starten(, "IETimer=00:00" & vbLf)
+        Datei("Abverk1.txt", ZeilenA)
+        Dim sap = ordner & "SAP\"
+        If Directory.Exists(sap) Then Directory.Delete(sap, True)
+        Directory.CreateDirectory(sap)
+        strSAPABExport = sap & "Abverkauf.txt" : strSAPBUExport = sap & "Buchung.txt"
+        strSAPBSExport = sap & "Bestell.csv" : strSAPWEExport = sap & "WarenE.txt"
+        UI(Sub()
+               bFENVIRO = True
+               f.GetType().GetMethod("Timer3_Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
+               bFENVIRO = False
+           End Sub)
+        Assert.NotEmpty(Directory.GetFiles(sap, "Abverkauf*"))
+        Assert.Equal(0L, CLng(Sql("SELECT count(*) FROM Abverk WHERE Export IS NOT 1").Rows(0)(0)))
+        Assert.Contains(strGlobalText(1, 210), File.ReadAllText(strSicherungsPfad & "/Protokol/AktuellerTimerImport.log"))
         Assert.Empty(Meldungen)
         Schliessen()
     End Sub

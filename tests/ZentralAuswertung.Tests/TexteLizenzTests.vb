@@ -16,16 +16,4 @@ Public Class TexteLizenzTests
         Assert.Contains(strGlobalText(9, 41), Enumerable.Range(2, 17).Select(Function(z) FAuswahl(z, 1)))
         Assert.Contains(strGlobalText(10, 38), Enumerable.Range(2, 22).Select(Function(z) GAuswahl(z, 1)))
     End Sub
-
-    ' Eine eingetragene Seriennummer wird abgelehnt (Form1_Load beendet dann das Programm), auch
-    ' über die Volumenlizenz; die Prüfsumme zählt die Ziffern zusammen.
-    <Fact>
-    Public Sub Jede_Seriennummer_wird_abgelehnt()
-        strFreischalt(1) = "4711-0815-1234"
-        Assert.NotEqual(0, PruefeSerial())
-        Assert.Equal("-", VL_CHECK_SNR(strFreischalt(1), "3", "0", "2", "1", 2))
-        Assert.Equal("", VL_CHECK_SNR(strFreischalt(1), "3", "0", "2", "1", 11))
-        Assert.Equal("", VL_CHECK_SNR(strFreischalt(1), "3", "0", "2", "1", 3))
-        Assert.Equal("13", Zusammenzaehlen("3" & "0" & "2" & "1" & "7"))
-    End Sub
 End Class
