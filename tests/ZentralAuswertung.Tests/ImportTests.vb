@@ -22,6 +22,16 @@ Public Class ImportTests
         Return CLng(Sql("SELECT count(*) FROM " & tabelle).Rows(0)(0))
     End Function
 
+    ' Ein leerer Ordner SAP für die vier Exportdateien.
+    Private Function SapOrdner() As String
+        Dim sap = ordner & "SAP\"
+        If Directory.Exists(sap) Then Directory.Delete(sap, True)
+        Directory.CreateDirectory(sap)
+        strSAPABExport = sap & "Abverkauf.txt" : strSAPBUExport = sap & "Buchung.txt"
+        strSAPBSExport = sap & "Bestell.csv" : strSAPWEExport = sap & "WarenE.txt"
+        Return sap
+    End Function
+
     ' Startet das Hauptfenster wie das Programm; vorher liegen die Dateien im Importordner.
     Private Sub Starten(Optional dateien As Action = Nothing, Optional ini As String = "")
         ordner = Datenordner()
@@ -99,11 +109,7 @@ Public Class ImportTests
     Public Sub Timer_exportiert_bei_der_FiBu_Art()
         Starten(, "IETimer=00:00" & vbLf)
         Datei("Abverk1.txt", ZeilenA)
-        Dim sap = ordner & "SAP\"
-        If Directory.Exists(sap) Then Directory.Delete(sap, True)
-        Directory.CreateDirectory(sap)
-        strSAPABExport = sap & "Abverkauf.txt" : strSAPBUExport = sap & "Buchung.txt"
-        strSAPBSExport = sap & "Bestell.csv" : strSAPWEExport = sap & "WarenE.txt"
+        Dim sap = SapOrdner()
         UI(Sub()
                bFENVIRO = True
                f.GetType().GetMethod("Timer3_Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
@@ -124,11 +130,7 @@ Public Class ImportTests
                     Datei("Bestell1.txt", ZeilenE)
                     Datei("WEWA1.txt", ZeilenF)
                 End Sub)
-        Dim sap = ordner & "SAP\"
-        If Directory.Exists(sap) Then Directory.Delete(sap, True)
-        Directory.CreateDirectory(sap)
-        strSAPABExport = sap & "Abverkauf.txt" : strSAPBUExport = sap & "Buchung.txt"
-        strSAPBSExport = sap & "Bestell.csv" : strSAPWEExport = sap & "WarenE.txt"
+        Dim sap = SapOrdner()
         Meldungen.Clear()
         UI(Sub()
                bFENVIRO = True
