@@ -7,7 +7,7 @@ Imports System.Globalization
 
 
 Module Allgemeines
-    Public Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hwnd As Long, ByVal wMsg As Long, ByVal wParam As Long, ByVal lparam As String) As Long
+    Public Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hwnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As IntPtr, ByVal lparam As String) As IntPtr
 
     Public Function HoleEintrag(ByVal s As String, ByVal pos As Long, ByVal tz As String) As String
 
@@ -124,6 +124,8 @@ ENDSUB:
             ' The text before the entry and the rest from its closing delimiter are kept. Example:
             ' "a;b;c", pos 2, "x" gives "a;" & "x" & ";c;".
             Dummy = Mid(sKopie, 2, StartPos - 2) & neuTxt & Mid(sKopie, EndPos)
+        Else
+            GoTo ENDSUB
         End If
 
         ' Drops the delimiter appended at the end, giving "a;x;c".
@@ -221,7 +223,7 @@ ENDSUB:
         wParam = 0
         TastenCode = 0
         lParam = TastenCode
-        MsgBox(SendMessage(hwndMsg, wMsg, wParam, lParam))
+        MsgBox(SendMessage(New IntPtr(hwndMsg), CInt(wMsg), New IntPtr(wParam), lParam))
     End Sub
 
     Private Function SqlWert(ByVal wert As String, ByVal strZZeichen As String) As String
