@@ -71,6 +71,8 @@ Partial Module DatenTools
             fsRest = New FileStream(tNeueRestDatei, FileMode.CreateNew)
         Catch objFehler As Exception
             MsgBox(strGlobalText(5, 10))
+            fsFile.Close()
+            If Not fsDat Is Nothing Then fsDat.Close()
             ALT1_TextDateiInDatenbank = 999
             Exit Function
         End Try
@@ -131,12 +133,12 @@ Partial Module DatenTools
                             ' In DataTable expressions only % and * are wildcards, so "_" matches
                             ' itself. A positive field 20 selects every BonNr starting with base +
                             ' "_", while zero or a negative value selects only those starting with
-                            ' base + "_-". The selected rows are deleted before the new row is
-                            ' added.
+                            ' base + "_-". The selected rows, except those added earlier in this
+                            ' run, are deleted before the new row is added.
                             strSuche = "BonNr LIKE '" & Replace(strBonBasis, "'", "''") & strLikeMuster & "'"
                             objSuchergebnis = objTabelleNEU.Select(strSuche)
                             For iIndex = 0 To objSuchergebnis.Length - 1
-                                objSuchergebnis(iIndex).Delete()
+                                If objSuchergebnis(iIndex).RowState <> DataRowState.Added Then objSuchergebnis(iIndex).Delete()
                             Next
                             strSuche = "BonNr LIKE '" & Replace(strBonBasis, "'", "''") & strLikeMuster & "'"
                             objSuchergebnis = objTabelleNEU.Select(strSuche)
@@ -452,14 +454,21 @@ Partial Module DatenTools
             strEingabe = objLesen.ReadLine
         Loop
 
-        ' MSDE picks the SqlClient adapter, otherwise OleDb. If Update throws, the exception
-        ' leaves the function here, before the files are closed and the source is deleted.
+        ' MSDE picks the SqlClient adapter, otherwise OleDb. If Update throws, the files are
+        ' closed and the exception leaves the function here, before the source is deleted.
         If bGeaendert Then
-            If MSDE Then
-                SQL_objDAdapter2.Update(objDSet2, InTabelle)
-            Else
-                objDAdapter2.Update(objDSet2, InTabelle)
-            End If
+            Try
+                If MSDE Then
+                    SQL_objDAdapter2.Update(objDSet2, InTabelle)
+                Else
+                    objDAdapter2.Update(objDSet2, InTabelle)
+                End If
+            Catch
+                objLesen.Close()
+                objSchreibenDat.Close()
+                objSchreibenRest.Close()
+                Throw
+            End Try
         End If
 
         REM --- Datei schließen
