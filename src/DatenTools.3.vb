@@ -55,6 +55,7 @@ Partial Module DatenTools
         Dim strLastBnr As String, feld_voll As Boolean, ersetzeBon As Boolean, bDatenVorhanden As Boolean, bDatenHinzugefuegt As Boolean
         Dim strQryAuswahlLast1 As String
         Dim strBezFelder As String
+        Dim bUpdateFehler As Boolean = False
 
         ' If the source cannot be opened, no file is created or deleted.
         Try
@@ -77,6 +78,8 @@ Partial Module DatenTools
             Stream = New FileStream(tNeueFehlerDatei, FileMode.CreateNew)
             Stream2 = New FileStream(tNeueRestDatei, FileMode.CreateNew)
         Catch ex As Exception
+            FS.Close()
+            If Not Stream Is Nothing Then Stream.Close()
             MsgBox(strGlobalText(5, 10))
             Exit Function
         End Try
@@ -134,12 +137,12 @@ Partial Module DatenTools
                         Select Case HoleEintrag(strTempText, 25, strImportTrennzeichen)
 
                             Case "1"
-                                ' feld_voll is never cleared inside the loop. After the first line
-                                ' with 1 in field 25, every later new bon in this file also
-                                ' deletes its stored rows.
+                                ' feld_voll follows field 25 of the current line. Only a line with
+                                ' 1 there lets a new bon delete its stored rows.
                                 feld_voll = True
 
                             Case Else
+                                feld_voll = False
 
 
                         End Select
@@ -478,9 +481,9 @@ Partial Module DatenTools
                     End If
 
                 Catch ex As Exception
-                    ' Only A lines of a bon that could be replaced are written to the error and
-                    ' remainder files here.
-                    If Was = "A" And ersetzeBon = True AndAlso k > 0 Then
+                    ' A lines are written to the error and remainder files here only when their
+                    ' bon could be replaced; lines of the other layouts always.
+                    If Was <> "A" Or (ersetzeBon = True AndAlso k > 0) Then
                         If Was = "A" Then strTempText = ErsetzeEintrag(strTempText, 25, strImportTrennzeichen, "0")
                         bDatenVorhanden = False
                         If Was = "E" Then
@@ -569,10 +572,11 @@ Partial Module DatenTools
 
         If bDatenHinzugefuegt = True Then
             Try
-                ' A single Update writes all adds, changes and deletes. If it fails, only a
-                ' message appears, and the source file is still deleted below.
+                ' A single Update writes all adds, changes and deletes. If it fails, a
+                ' message appears, and the source file is kept below.
                 objDAdapter2.Update(objDSet2, InTabelle)
             Catch ex As Exception
+                bUpdateFehler = True
                 MsgBox(ex.Message)
             End Try
         End If
@@ -607,9 +611,9 @@ Partial Module DatenTools
         End Try
 
         Try
-            ' The source file is deleted whenever this point is reached, including after the early
-            ' stop for an evaluation that is already stored.
-            Kill(tNeueDatei)
+            ' The source file is deleted whenever this point is reached and the Update did not fail,
+            ' including after the early stop for an evaluation that is already stored.
+            If Not bUpdateFehler Then Kill(tNeueDatei)
         Catch ex As Exception
             MsgBox(strGlobalText(5, 14) & " '" & tNeueDatei & "' " & strGlobalText(5, 15))
 
