@@ -24,14 +24,17 @@ Partial Module DatenTools
         End Try
         ' Encoding.Default is the system ANSI code page.
         objStrLeser = New StreamReader(objQuelleDatei, System.Text.Encoding.Default)
-        strLesen = objStrLeser.ReadLine
-        Do While Not strLesen Is Nothing
-            If Len(strLesen) > 0 Then
-                xxx_Abverkaufszeile_in_DGrid(strLesen, Grid)
-            End If
+        Try
             strLesen = objStrLeser.ReadLine
-        Loop
-        objStrLeser.Close()
+            Do While Not strLesen Is Nothing
+                If Len(strLesen) > 0 Then
+                    xxx_Abverkaufszeile_in_DGrid(strLesen, Grid)
+                End If
+                strLesen = objStrLeser.ReadLine
+            Loop
+        Finally
+            objStrLeser.Close()
+        End Try
         objStrLeser = Nothing
         objQuelleDatei = Nothing
     End Sub
