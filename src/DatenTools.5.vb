@@ -123,6 +123,7 @@ Partial Module DatenTools
         ' Encoding.Default is the system ANSI code page. The file must be saved in that code page
         ' for umlauts to read correctly.
         datei = New System.IO.StreamReader(stream, System.Text.Encoding.Default)
+        Try
 
         strSuche = Trim(datei.ReadLine)
         Do While Not strSuche Is Nothing
@@ -306,7 +307,7 @@ Partial Module DatenTools
                     ' Only a value five characters long after trimming is accepted. Anything else
                     ' leaves the default "11111".
                     If Len(Trim(Mid(strSuche, InStr(1, strSuche, "=", 1) + 1))) = 5 Then
-                        strBenutzerTyp = Mid(strSuche, InStr(1, strSuche, "=", 1) + 1)
+                        strBenutzerTyp = Trim(Mid(strSuche, InStr(1, strSuche, "=", 1) + 1))
                     End If
                 End If
 
@@ -613,7 +614,9 @@ Partial Module DatenTools
         If Len(strImportPfad) > 0 Then
             If Right(strImportPfad, 1) = "\" Then strImportPfad = Left(strImportPfad, Len(strImportPfad) - 1)
         End If
-        datei.Close()
+        Finally
+            datei.Close()
+        End Try
         datei = Nothing
         stream = Nothing
         ' DB_Provider=0 gives Jet 4.0, anything else ACE 12.0. Parts 3 and 4 make the JRO compaction strings.
