@@ -104,6 +104,7 @@ Partial Module DatenTools
 
         Catch oerror As Exception
             MsgBox(oerror.Message)
+            objGrid.ResumeLayout()
             Exit Sub
         End Try
 
