@@ -277,6 +277,9 @@ Partial Module DatenTools
                 mySmtpClient.Send(Supportmail)
             Catch ex As Exception
                 Sende_Mail_SMTP = Err.Number & ": " & ex.Message & "/" & ex.StackTrace.ToString
+            Finally
+                mySmtpClient.Dispose()
+                Supportmail.Dispose()
             End Try
 
         End If
