@@ -366,11 +366,15 @@ Partial Module DatenTools
     Public Function ErsetzeZeichen(ByVal txtText As String, ByVal strAlt As String, ByVal strNeu As String) As String
         Dim iPos As Integer
 
-        For iPos = 1 To Len(txtText)
+        iPos = 1
+        Do While iPos <= Len(txtText)
             If Mid(txtText, iPos, 1) = strAlt Then
                 txtText = Left(txtText, iPos - 1) & strNeu & Mid(txtText, iPos + 1)
+                iPos += Len(strNeu)
+            Else
+                iPos += 1
             End If
-        Next
+        Loop
 
         Return txtText
     End Function
@@ -415,10 +419,15 @@ Partial Module DatenTools
                 End If
             Catch ex As Exception
                 MsgBox(ex.Message)
+                If MSDE Then
+                    SQL_objConn1.Close()
+                Else
+                    objConn1.Close()
+                End If
                 Return False
             End Try
 
-            ' Closed only after a successful fill. The filled dataset stays usable without the
+            ' Closed once the fill has run. The filled dataset stays usable without the
             ' connection.
             If MSDE Then
                 SQL_objConn1.Close()
@@ -465,6 +474,9 @@ Partial Module DatenTools
             fsFehlerLog = New FileStream(strImportDatei & "." & strGlobalText(5, 31), FileMode.Create, FileAccess.Write)
             fsFehlerDaten = New FileStream(strImportDatei & "." & strGlobalText(5, 32), FileMode.Create, FileAccess.Write)
         Catch ex As Exception
+            If fsFehlerLog IsNot Nothing Then
+                fsFehlerLog.Close()
+            End If
             MsgBox(strGlobalText(5, 3))
             bOK = False
             Return bOK
@@ -537,7 +549,7 @@ Partial Module DatenTools
             If G_DOEVENTS_AKTIV Then
                 Application.DoEvents()
             End If
-            bOK = False
+            If iDoppelt + iFehler > 0 Then bOK = False
         Next
 
         If iDoppelt + iFehler > 0 Then
