@@ -192,6 +192,8 @@ Partial Module DatenTools
             objFehlerstream = New FileStream(tNeueFehlerDatei, FileMode.CreateNew)
             objReststream = New FileStream(tNeueRestDatei, FileMode.CreateNew)
         Catch ex As Exception
+            objDatenstream.Close()
+            If objFehlerstream IsNot Nothing Then objFehlerstream.Close()
             MsgBox(strGlobalText(5, 10), MsgBoxStyle.OkOnly)
             TextDateiInDatenbank = "NE"
             Exit Function
@@ -1097,7 +1099,7 @@ Partial Module DatenTools
                                         If lStringArrayCount > 0 Then
 
                                             '** Bisherige Kopie-Datei ableschen... **
-                                            tDeleteDatei = strDataPfad & "KaBu_Del.tmp"
+                                            tDeleteDatei = strSicherungsPfad & "\Temp\KaBu_Del.tmp"
 
                                             Try
                                                 ' FileMode.Create empties an existing temp file, so
@@ -1209,6 +1211,8 @@ Partial Module DatenTools
 
                                     Catch ex As Exception
                                         MsgBox("Fehler (2) Nr. " & Err.Number & ": " & Err.Description, MsgBoxStyle.OkOnly)
+                                        bNewSatz = False
+                                        Throw
                                     End Try
 
                                     Try
@@ -1315,12 +1319,15 @@ Partial Module DatenTools
                                         End If
 
                                     Catch ex As Exception
+                                        If objDeleteInStreamReader IsNot Nothing Then objDeleteInStreamReader.Close()
                                         MsgBox("Fehler (4) Nr. " & Err.Number & ": " & Err.Description, MsgBoxStyle.OkOnly)
+                                        bNewSatz = False
+                                        Throw
                                     End Try
 
-                                    ' This delete runs after the two Try blocks above and does
-                                    ' not depend on whether they succeeded. A failure in the
-                                    ' copy step is only reported in a message box.
+                                    ' This delete runs only after the two Try blocks above
+                                    ' succeeded. A failure in the copy step keeps the stored
+                                    ' period and sends the header to the error path.
                                     bErg = NeueDBVerbindung(InTabelle, "DELETE * FROM " & InTabelle & " WHERE " & tSuchnach)
 
                                 Else
@@ -1579,6 +1586,8 @@ Partial Module DatenTools
 
                                     Catch ex As Exception
                                         MsgBox("Fehler (2) Nr. " & Err.Number & ": " & Err.Description, MsgBoxStyle.OkOnly)
+                                        bNewSatz = False
+                                        Throw
                                     End Try
 
                                     Try
@@ -1680,11 +1689,14 @@ Partial Module DatenTools
                                         End If
 
                                     Catch ex As Exception
+                                        If objDeleteInStreamReader IsNot Nothing Then objDeleteInStreamReader.Close()
                                         MsgBox("Fehler (4) Nr. " & Err.Number & ": " & Err.Description, MsgBoxStyle.OkOnly)
+                                        bNewSatz = False
+                                        Throw
                                     End Try
 
-                                    ' As in the old layout, this delete runs whether or not
-                                    ' the copy step succeeded.
+                                    ' As in the old layout, this delete runs only when the
+                                    ' copy step succeeded.
                                     bErg = NeueDBVerbindung(InTabelle, "DELETE * FROM " & InTabelle & " WHERE " & tSuchnach)
 
                                 Else
