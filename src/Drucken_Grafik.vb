@@ -955,6 +955,7 @@ Module Drucken_Grafik
             End Try
 
             If iLayoutID = 2 Then
+                If Not sReader Is Nothing Then sReader.Close()
                 bUmstetzungstabelleOkay = True
             End If
 
@@ -1044,14 +1045,14 @@ Module Drucken_Grafik
 
                 Try
 
-                    If bLuLaufrufen = True And G_bAUTOMATISCHERTIMERDURCHLAUF = False Then
+                    If bLuLaufrufen = True And bLuLDrucken = True And G_bAUTOMATISCHERTIMERDURCHLAUF = False Then
                         ' Example: i = 9 with intPosit 39 gives Int(10 / 40 * 100 + 0.5) = 25
                         ' percent.
                         intPrintResult = Int(((i + 1) / (intPosit + 1)) * 100 + 0.5)
                         lstLst.Core.LlPrintSetBoxText("Drucken ...", intPrintResult)
                     End If
 
-                    If bLuLaufrufen = True Then lstLst.Core.LlDefineFieldStart()
+                    If bLuLaufrufen = True And bLuLDrucken = True Then lstLst.Core.LlDefineFieldStart()
 
                     ' Returns the first grid row with this main and sub category, or -1. It leaves
                     ' in strSummenZeilen the column sums of all such rows from the first
@@ -1148,6 +1149,10 @@ Module Drucken_Grafik
 
                         For lSpalte = 4 To iAnzahlSpaltenInGrid - 1
                             strAktuelleGridZeile(lSpalte) = strVJAktuelleGridZeile(lSpalte)
+                        Next
+
+                        For j = 0 To iAnzDzuWertendeSpalten - 1
+                            If bLuLDrucken = True Then lstLst.Core.LlDefineFieldExt("Auswertung" & Format(j + 1, "00"), NixNullZahl(strAktuelleGridZeile(iGruppenSpaltenAnz + j)), LlFieldType.Numeric)
                         Next
 
                     End If
@@ -1671,6 +1676,7 @@ Module Drucken_Grafik
             End Try
 
             If iLayoutID = 2 Then
+                If Not sReader Is Nothing Then sReader.Close()
                 bUmstetzungstabelleOkay = True
             End If
 
@@ -2286,7 +2292,7 @@ Module Drucken_Grafik
                 Exit Function
             End Try
 
-            If bLuLaufrufen = True And G_bAUTOMATISCHERTIMERDURCHLAUF = False Then
+            If bLuLaufrufen = True And bLuLDrucken = True And G_bAUTOMATISCHERTIMERDURCHLAUF = False Then
                 ' The progress bar shows 45 before the lookup, 90 during it, and 90 to 100 while
                 ' the rows print.
                 sProgressBarstand = 45
@@ -2365,12 +2371,12 @@ Module Drucken_Grafik
                         ' Keeps the window and the progress box responsive while the sales table
                         ' is scanned row by row.
                         Application.DoEvents()
-                        lstLst.Core.LlPrintSetBoxText("Artikelinformationen aktualisieren (" & iAnzahlderSummierelemente & "/" & maxR & ") " & Format(i + 1, "#,##0") & "/" & Format(objTabelleNEU.Rows.Count, "#,##0") & " ...", sProgressBarstand)
+                        If bLuLDrucken = True Then lstLst.Core.LlPrintSetBoxText("Artikelinformationen aktualisieren (" & iAnzahlderSummierelemente & "/" & maxR & ") " & Format(i + 1, "#,##0") & "/" & Format(objTabelleNEU.Rows.Count, "#,##0") & " ...", sProgressBarstand)
                     End If
 
                     strArtikelNr = CStr(objTabelleNEU.Rows(i)("ArtNr"))
-                    strArtBez = CStr(objTabelleNEU.Rows(i)("ArtBez"))
-                    strWarengruppe = CStr(objTabelleNEU.Rows(i)("Warengruppe"))
+                    strArtBez = objTabelleNEU.Rows(i)("ArtBez").ToString()
+                    strWarengruppe = objTabelleNEU.Rows(i)("Warengruppe").ToString()
 
                     If IsNumeric(objTabelleNEU.Rows(i)("Einzelpreis")) Then
                         dWert = CDbl(objTabelleNEU.Rows(i)("Einzelpreis"))
@@ -2426,7 +2432,7 @@ Module Drucken_Grafik
                 If Not Ischnull(Grid_fuer_LuL(ii, 0)) Or ii > 50 Then
 
                     Try
-                        If bLuLaufrufen = True And G_bAUTOMATISCHERTIMERDURCHLAUF = False Then
+                        If bLuLaufrufen = True And bLuLDrucken = True And G_bAUTOMATISCHERTIMERDURCHLAUF = False Then
                             ' Maps the printed rows onto the last tenth of the bar. For example,
                             ' row 27 of 53 gives 90 + Int(27 / 53 * 10 + 0.5) = 95.
                             sProgressBarstand = 90 + Int(ii / iDruckZeilen * 10 + 0.5)
