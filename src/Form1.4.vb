@@ -165,17 +165,22 @@ Partial Public Class Form1
                 Dim myconnectionstring As String = G_DB_PROVIDER1 & strHauptdatenbank & G_DB_PROVIDER2 & strDBPass
                 Dim myconnection As New OleDbConnection(myconnectionstring)
                 Dim mycommand As New OleDbCommand(selectstring1, myconnection)
-                myconnection.Open()
-                mycommand.UpdatedRowSource = UpdateRowSource.Both
-                ' ExecuteNonQuery returns the number of deleted rows, which is shown in front of
-                ' the localized text.
-                MsgBox(mycommand.ExecuteNonQuery & " " & strGlobalText(1, 165))
-                myconnection.Close()
-                myconnection = Nothing
+                Using myconnection
+                    Using mycommand
+                        myconnection.Open()
+                        mycommand.UpdatedRowSource = UpdateRowSource.Both
+                        ' ExecuteNonQuery returns the number of deleted rows, which is shown in
+                        ' front of the localized text.
+                        MsgBox(mycommand.ExecuteNonQuery & " " & strGlobalText(1, 165))
+                        myconnection.Close()
+                        myconnection = Nothing
+                    End Using
+                End Using
             Catch mye As Exception
+                MsgBox(mye.Message)
             End Try
 
-            ' This line is reached even when the delete throws, because the Catch swallows the
+            ' This line is reached even when the delete throws, because the Catch handles the
             ' exception, so the form never stays locked.
             Sperren_Freigeben(True)
             bAbfrage = False

@@ -7,6 +7,7 @@ Imports Mono.Data.Sqlite
 Namespace Global.System.Data.OleDb
 
     Public Class OleDbConnection
+        Implements IDisposable
         Friend ReadOnly Sqlite As SqliteConnection
 
         ' Jet connection string: only "Data Source" is used (backslashes become "/"), the password is ignored.
@@ -22,9 +23,14 @@ Namespace Global.System.Data.OleDb
         Public Sub Close()
             Sqlite.Close()
         End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Sqlite.Dispose()
+        End Sub
     End Class
 
     Public Class OleDbCommand
+        Implements IDisposable
         Private ReadOnly strSQL As String
         Private ReadOnly Verbindung As OleDbConnection
         Public Property UpdatedRowSource As UpdateRowSource
@@ -40,6 +46,10 @@ Namespace Global.System.Data.OleDb
                 Return cmd.ExecuteNonQuery()
             End Using
         End Function
+
+        ' Holds nothing: each ExecuteNonQuery makes and disposes its own SQLite command.
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 
     Public Class OleDbDataAdapter
