@@ -156,6 +156,7 @@ Partial Public Class Form1
             End If
             If intAnzahlZeilen_Abverkauf > 0 And Export_OK Then
                 objStreamWriter_Textdatei = New StreamWriter(objFileStream_Textdatei, System.Text.Encoding.Default)
+                Try
                 For intZaehler = 0 To intAnzahlZeilen_Abverkauf - 1
 
                     ' Set for every processed row in any section; it decides which of the two
@@ -263,12 +264,20 @@ Partial Public Class Form1
                         End If
                     Catch ex As System.Exception
                         MsgBox(Err.Number & ": " & Err.Description)
+                        objTabelleNEU.Rows(intZaehler).RejectChanges()
+                        bSchreiben = False
+                        Export_Error = True
                     End Try
 
                     If bSchreiben Then
                         objStreamWriter_Textdatei.WriteLine(strZeileninhalt)
                     End If
                 Next intZaehler
+                Catch
+                    objStreamWriter_Textdatei.Close()
+                    Sperren_Freigeben(True)
+                    Throw
+                End Try
                 objStreamWriter_Textdatei.Close()
                 objStreamWriter_Textdatei = Nothing
                 objFileStream_Textdatei = Nothing
@@ -331,6 +340,7 @@ Partial Public Class Form1
             End If
             If intAnzahlZeilen_Abverkauf > 0 And Export_OK Then
                 objStreamWriter_Textdatei = New StreamWriter(objFileStream_Textdatei, System.Text.Encoding.Default)
+                Try
                 For intZaehler = 0 To intAnzahlZeilen_Abverkauf - 1
 
                     Export_Erfolgt = True
@@ -367,9 +377,9 @@ Partial Public Class Form1
 
                     ' Steuerkennzahl
                     dSteuersatz = objTabelleNEU.Rows(intZaehler)("Steuersatz")
-                    ' Unlike section 1, strSteuerID is not reset before this lookup. A tax rate
-                    ' without a table entry therefore keeps the ID of the previously processed
-                    ' row.
+                    ' As in section 1, strSteuerID is reset before this lookup, so a tax rate
+                    ' without a table entry gives "0".
+                    strSteuerID = "0"
                     uebertragLoopCounter = 0
                     While uebertragLoopCounter <= 9
                         If Not Ischnull(strSAPSteuer(uebertragLoopCounter, 1)) Then
@@ -422,10 +432,18 @@ Partial Public Class Form1
                         End If
                     Catch ex As System.Exception
                         MsgBox(Err.Number & ": " & Err.Description)
+                        objTabelleNEU.Rows(intZaehler).RejectChanges()
+                        Export_Error = True
+                        Continue For
                     End Try
 
                     objStreamWriter_Textdatei.WriteLine(strZeileninhalt)
                 Next intZaehler
+                Catch
+                    If objStreamWriter_Textdatei IsNot Nothing Then objStreamWriter_Textdatei.Close()
+                    Sperren_Freigeben(True)
+                    Throw
+                End Try
             End If
         End If
 
@@ -468,6 +486,7 @@ Partial Public Class Form1
                 If objStreamWriter_Textdatei Is Nothing Then
                     objStreamWriter_Textdatei = New StreamWriter(objFileStream_Textdatei, System.Text.Encoding.Default)
                 End If
+                Try
                 For intZaehler = 0 To intAnzahlZeilen_Abverkauf - 1
 
                     Export_Erfolgt = True
@@ -504,6 +523,7 @@ Partial Public Class Form1
 
                     ' Steuerkennzahl
                     dSteuersatz = objTabelleNEU.Rows(intZaehler)("Steuersatz")
+                    strSteuerID = "0"
                     uebertragLoopCounter = 0
                     While uebertragLoopCounter <= 9
                         If Not Ischnull(strSAPSteuer(uebertragLoopCounter, 1)) Then
@@ -538,6 +558,11 @@ Partial Public Class Form1
 
                     objStreamWriter_Textdatei.WriteLine(strZeileninhalt)
                 Next intZaehler
+                Catch
+                    If objStreamWriter_Textdatei IsNot Nothing Then objStreamWriter_Textdatei.Close()
+                    Sperren_Freigeben(True)
+                    Throw
+                End Try
             End If
         End If
 
@@ -550,6 +575,7 @@ Partial Public Class Form1
             objTabelleNEU = objDSet2.Tables("Buchungen")
             intAnzahlZeilen_Abverkauf = objTabelleNEU.Rows.Count
             If intAnzahlZeilen_Abverkauf > 0 Then
+                Try
                 For intZaehler = 0 To intAnzahlZeilen_Abverkauf - 1
 
                     If G_DOEVENTS_AKTIV Then
@@ -580,6 +606,11 @@ Partial Public Class Form1
                     End Try
 
                 Next intZaehler
+                Catch
+                    If objStreamWriter_Textdatei IsNot Nothing Then objStreamWriter_Textdatei.Close()
+                    Sperren_Freigeben(True)
+                    Throw
+                End Try
             End If
         End If
 
@@ -616,6 +647,7 @@ Partial Public Class Form1
 
             If intAnzahlZeilen_Abverkauf > 0 Then
 
+                Try
                 For intZaehler = 0 To intAnzahlZeilen_Abverkauf - 1
 
                     Export_Erfolgt = True
@@ -675,6 +707,7 @@ Partial Public Class Form1
                         End If
                         Importdatenzeilen_Abverkauf(4) = "UNBAR"
                         dSteuersatz = objTabelleNEU.Rows(intZaehler)("Steuer")
+                        strSteuerID = "0"
                         uebertragLoopCounter = 0
                         While uebertragLoopCounter <= 9
                             If Not Ischnull(strSAPSteuer(uebertragLoopCounter, 1)) Then
@@ -785,6 +818,7 @@ Partial Public Class Form1
                         End If
 
                         dSteuersatz = objTabelleNEU.Rows(intZaehler)("Steuer")
+                        strSteuerID = "0"
                         uebertragLoopCounter = 0
                         While uebertragLoopCounter <= 9
                             If Not Ischnull(strSAPSteuer(uebertragLoopCounter, 1)) Then
@@ -825,6 +859,9 @@ Partial Public Class Form1
                         End If
                     Catch ex As System.Exception
                         MsgBox(Err.Number & ": " & Err.Description)
+                        objTabelleNEU.Rows(intZaehler).RejectChanges()
+                        Export_Error = True
+                        Continue For
                     End Try
 
                     ' Abverkauf_Buchungen_SAP-Tabelle
@@ -877,6 +914,11 @@ Partial Public Class Form1
                         objDAdapter3.Update(objDSet3, "Abverkauf_Buchungen_SAP")
                     End If
                 Next intZaehler
+                Catch
+                    If objStreamWriter_Textdatei IsNot Nothing Then objStreamWriter_Textdatei.Close()
+                    Sperren_Freigeben(True)
+                    Throw
+                End Try
             End If
             ' Eigene Tabelle Abverkauf_Buchungen_SAP ausgeben !!
 
@@ -917,6 +959,7 @@ Partial Public Class Form1
                     If objStreamWriter_Textdatei Is Nothing Then
                         objStreamWriter_Textdatei = New StreamWriter(objFileStream_Textdatei, System.Text.Encoding.Default)
                     End If
+                    Try
                     For intZaehler = 0 To intAnzahlZeilen_Abverkauf - 1
 
                         Export_Erfolgt = True
@@ -960,6 +1003,11 @@ Partial Public Class Form1
 
                         objStreamWriter_Textdatei.WriteLine(strZeileninhalt)
                     Next intZaehler
+                    Catch
+                        If objStreamWriter_Textdatei IsNot Nothing Then objStreamWriter_Textdatei.Close()
+                        Sperren_Freigeben(True)
+                        Throw
+                    End Try
                 End If
             End If
         End If
@@ -1019,6 +1067,7 @@ Partial Public Class Form1
             End If
             If intAnzahlZeilen_Abverkauf > 0 And Export_OK Then
                 objStreamWriter_Textdatei = New StreamWriter(objFileStream_Textdatei, System.Text.Encoding.Default)
+                Try
                 For intZaehler = 0 To intAnzahlZeilen_Abverkauf - 1
 
                     Export_Erfolgt = True
@@ -1093,10 +1142,18 @@ Partial Public Class Form1
                         End If
                     Catch ex As System.Exception
                         MsgBox(Err.Number & ": " & Err.Description)
+                        objTabelleNEU.Rows(intZaehler).RejectChanges()
+                        Export_Error = True
+                        Continue For
                     End Try
 
                     objStreamWriter_Textdatei.WriteLine(strZeileninhalt)
                 Next intZaehler
+                Catch
+                    If objStreamWriter_Textdatei IsNot Nothing Then objStreamWriter_Textdatei.Close()
+                    Sperren_Freigeben(True)
+                    Throw
+                End Try
                 objStreamWriter_Textdatei.Close()
                 objStreamWriter_Textdatei = Nothing
                 objFileStream_Textdatei = Nothing
@@ -1145,6 +1202,7 @@ Partial Public Class Form1
             If intAnzahlZeilen_Abverkauf > 0 And Export_OK Then
                 objStreamWriter_Textdatei = New StreamWriter(objFileStream_Textdatei, System.Text.Encoding.Default)
 
+                Try
                 For intZaehler = 0 To intAnzahlZeilen_Abverkauf - 1
 
                     Export_Erfolgt = True
@@ -1226,10 +1284,18 @@ Partial Public Class Form1
                         End If
                     Catch ex As System.Exception
                         MsgBox(Err.Number & ": " & Err.Description)
+                        objTabelleNEU.Rows(intZaehler).RejectChanges()
+                        Export_Error = True
+                        Continue For
                     End Try
 
                     objStreamWriter_Textdatei.WriteLine(strZeileninhalt)
                 Next intZaehler
+                Catch
+                    If objStreamWriter_Textdatei IsNot Nothing Then objStreamWriter_Textdatei.Close()
+                    Sperren_Freigeben(True)
+                    Throw
+                End Try
                 objStreamWriter_Textdatei.Close()
                 objStreamWriter_Textdatei = Nothing
                 objFileStream_Textdatei = Nothing
