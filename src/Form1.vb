@@ -690,8 +690,8 @@ Partial Public Class Form1
                         SUMfeld = "Sum(Gesamtpreis) as GSumme0 "
                 End Select
                 If MSDE Then
+                    strPivot = " PIVOT (" & Strings.Split(SUMfeld, " as ")(0) & " FOR " & VK3 & " IN ([BHA], [DEMO]))"
                     SUMfeld = ""
-                    strPivot = " PIVOT (" & SUMfeld & " FOR " & VK3 & " IN ([BHA], [DEMO]))"
                 Else
                     SUMfeld = "Transform " & SUMfeld
                     strPivot = " PIVOT " & VK3
