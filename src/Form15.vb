@@ -410,7 +410,7 @@ Public Class Form15
                     LuLDrucken1(objDSet2, "KBJournal_2")
                     LuLDrucken1(objDSet3, "KBJournal_3")
                 Else
-                    Dim p As C1.Win.C1FlexGrid.GridPrinter
+                    Dim p As C1.Win.C1FlexGrid.GridPrinter = KBJ_Grid1.PrintParameters
                     p.PrintDocument.Print()
                 End If
 
@@ -548,7 +548,7 @@ Public Class Form15
             LuLDrucken1(objDSet2, "KBJournal_2")
             LuLDrucken1(objDSet3, "KBJournal_3")
         Else
-            Dim p As C1.Win.C1FlexGrid.GridPrinter
+            Dim p As C1.Win.C1FlexGrid.GridPrinter = KBJ_Grid1.PrintParameters
             p.PrintDocument.Print()
         End If
     End Sub

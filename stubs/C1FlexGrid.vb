@@ -78,6 +78,13 @@ Namespace C1.Win.C1FlexGrid
 
         Public ReadOnly Property Rows As RowCollection
         Public ReadOnly Property Cols As ColumnCollection
+
+        ' The printer of the grid, with the PrintDocument that prints its cells.
+        Public ReadOnly Property PrintParameters As GridPrinter
+            Get
+                Return New GridPrinter(Me)
+            End Get
+        End Property
         Public Property AllowSorting As AllowSortingEnum = AllowSortingEnum.MultiColumn
         Public Property AllowDragging As AllowDraggingEnum
         Public Property StyleInfo As String
