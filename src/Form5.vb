@@ -21,9 +21,12 @@ Public Class Form5
 
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
         Me.Cursor = Cursors.WaitCursor
-        ' The chart is always written to this fixed path, with no file dialog.
-        Call C1Chart1.SaveChartToFile("C:\ZAMChart.xml")
-        Me.Cursor = Cursors.Default
+        ' The chart is always written to this fixed file in the user's Documents folder, with no file dialog.
+        Try
+            Call C1Chart1.SaveChartToFile(System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "ZAMChart.xml"))
+        Finally
+            Me.Cursor = Cursors.Default
+        End Try
     End Sub
 
     Private Sub Form5_Load(sender As Object, e As EventArgs) Handles MyBase.Load
