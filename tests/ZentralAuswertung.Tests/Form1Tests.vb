@@ -149,6 +149,8 @@ Public Class Form1Tests
     Public Sub Druckknoepfe_geben_das_Grid_an_List_und_Label()
         Starten()
         Sql("INSERT INTO Abverk (BonNr, Filiale, Kasse, Datum, ArtNr, ArtBez, Warengruppe, Menge, Gesamtpreis, Steuer, EKPreis, Vorgangsnummer) VALUES ('A1','1',1,'2024-01-05 00:00:00','4711','Brot','WG1',1,10,19,5,'V1')")
+        ' Ein Verkauf ohne Artikeltext und Warengruppe.
+        Sql("INSERT INTO Abverk (BonNr, Filiale, Kasse, Datum, ArtNr, Menge, Gesamtpreis, Steuer, EKPreis, Vorgangsnummer) VALUES ('A2','1',1,'2024-01-05 00:00:00','4712',1,5,19,2,'V2')")
         UI(Sub()
                bZAMDemo = False
                bFENVIRO = True

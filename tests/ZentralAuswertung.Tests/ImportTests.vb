@@ -80,6 +80,22 @@ Public Class ImportTests
         Schliessen()
     End Sub
 
+    ' Ein Kassenbuch im alten Format (Kopf: Auswertungsdatum, -zeit, Monat, Jahr, Filiale, Kasse) ersetzt die
+    ' ältere Auswertung desselben Monats; deren exportierte Buchungen kommen vorher nach Kassenbuecher_Del.
+    <Fact>
+    Public Sub Kassenbuch_ersetzt_den_Monat_und_sichert_die_exportierten_Buchungen()
+        Starten()
+        For Each zeit In {"10:00:00", "11:00:00"}
+            Datei("Kassenbuch1.txt", "05.03.2016;" & zeit & ";3;2016;12;3" & vbLf & "05.03.2016;3;Einzahlung;B1;1000;1600;50,00;0;19;7,98;;Bem")
+            UI(Sub() Assert.Equal(1, f.DateienEinlesen("C", True)))
+            Sql("UPDATE Kassenbuecher SET Export = 1")
+        Next
+        Assert.Equal(1, Anzahl("Kassenbuecher WHERE AuswertungsZeit LIKE '%11:00:00'"))
+        Assert.Equal(-50.0, CDbl(Sql("SELECT Einnahmen FROM Kassenbuecher_Del").Rows.Cast(Of DataRow).Single()(0)))
+        Assert.Empty(Meldungen)
+        Schliessen()
+    End Sub
+
     <Fact>
     Public Sub Timer_liest_ein_und_schreibt_beide_Protokolle()
         Starten(, "IETimer=" & Format(If(Now.AddMinutes(-1) < Today, Today, Now.AddMinutes(-1)), "HH:mm") & vbLf & "IETImportKontrollDatei=1" & vbLf)
@@ -130,6 +146,8 @@ Public Class ImportTests
                     Datei("Bestell1.txt", ZeilenE)
                     Datei("WEWA1.txt", ZeilenF)
                 End Sub)
+        ' Eine Buchung zu 16 %, für den es in der Steuertabelle keinen Schlüssel gibt, nach einer zu 19 %.
+        Sql("INSERT INTO Buchungen (Filiale, Kasse, Datum, KaBuNr, Steuersatz, BarBetrag, UnBarBetrag, iStatus1, Vorfallcode) VALUES ('12',3,'2016-03-05 00:00:00',1002,16,20,0,0,'V2')")
         Dim sap = SapOrdner()
         Meldungen.Clear()
         UI(Sub()
@@ -144,6 +162,8 @@ Public Class ImportTests
         Assert.Equal(4, Directory.GetFiles(sap).Length)
         Assert.Equal({strGlobalText(1, 210) & vbCr, strGlobalText(1, 211) & vbCr}, Meldungen)
         Assert.Contains("LIEF_12-4712_1;", File.ReadAllText(Directory.GetFiles(sap, "Abverkauf*")(0)))
+        Dim buchungen = File.ReadAllLines(Directory.GetFiles(sap, "Buchung*")(0))
+        Assert.Equal({"1", "0"}, buchungen.Where(Function(z) z.Split(";"c)(1) <> "").Select(Function(z) z.Split(";"c)(4)))
         For Each t In {"Abverk", "Buchungen", "Bestellungen", "WEWA"}
             Assert.Equal(0, CLng(Sql("SELECT count(*) FROM " & t & " WHERE Export IS NOT 1").Rows(0)(0)))
         Next
