@@ -14,7 +14,7 @@ Partial Class Form4
     'Wird vom Windows Form-Designer benötigt.
     Private components As System.ComponentModel.IContainer
 
-    ' Die übrigen Steuerelemente, die InitializeComponent (Form4.3.Designer.vb) anlegt.
+    ' Die übrigen Steuerelemente, die InitializeComponent (Form4.InitializeComponent.Designer.vb) anlegt.
     Friend WithEvents ContextMenu1 As System.Windows.Forms.ContextMenu
     Friend WithEvents ImageListAll As System.Windows.Forms.ImageList
     Friend WithEvents HelpProvider1 As System.Windows.Forms.HelpProvider
