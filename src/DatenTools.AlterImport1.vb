@@ -31,7 +31,7 @@ Partial Module DatenTools
         Dim strAuswertungsJahr As String
         Dim strKassenNr As String
         Dim lKaBuNr As Long
-        Dim objSammler As Class1.DatenSammler
+        Dim objSammler As Datenzugriff.DatenSammler
 
         REM --- Lese-Puffer
         Dim objLesen As StreamReader
@@ -300,7 +300,7 @@ Partial Module DatenTools
                             ' equal stamp counts as found, importing the same file a second time
                             ' stops at the header.
                             strSuche = strSuche & " and ((AuswertungsDatum > " & strSQLDatum(dVonDatum) & ") or ((AuswertungsDatum = " & strSQLDatum(dVonDatum) & ") and AuswertungsZeit >= " & strSQLZeit(dBisDatum) & "))"
-                            objSammler = New Class1.DatenSammler With {.Datenbank = strHauptdatenbank, .Tabelle = "Kassenbuecher", .AnzeigeObj = Nothing, .Anzahlberechnen = True, .SQLVerbindung = strSuche}
+                            objSammler = New Datenzugriff.DatenSammler With {.Datenbank = strHauptdatenbank, .Tabelle = "Kassenbuecher", .AnzeigeObj = Nothing, .Anzahlberechnen = True, .SQLVerbindung = strSuche}
                             objSammler.Verbinden()
                             ' If such a row exists, the loop ends and no entry of this file is
                             ' imported, yet the file is still deleted further down. Otherwise all
@@ -315,7 +315,7 @@ Partial Module DatenTools
                                     strSuche = strSuche & " and Kasse = " & strKassenNr
                                 End If
                                 strSuche = strSuche & " and ((AuswertungsDatum < " & strSQLDatum(dVonDatum) & ") or ((AuswertungsDatum = " & strSQLDatum(dVonDatum) & ") and AuswertungsZeit <= " & strSQLZeit(dBisDatum) & "))"
-                                With New Class1.DatenSammler
+                                With New Datenzugriff.DatenSammler
                                     .Datenbank = strHauptdatenbank
                                     .Tabelle = "Kassenbuecher"
                                     .AnzeigeObj = Nothing

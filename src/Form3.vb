@@ -689,7 +689,7 @@ Public Class Form3
 
 
             StatusBar1.Text = strGlobalText(2, 71)
-            Dim DSammler As New Class1.DatenSammler
+            Dim DSammler As New Datenzugriff.DatenSammler
             DSammler.Datenbank = strHauptdatenbank
             DSammler.Tabelle = "Bestand"
             DSammler.SQLVerbindung = strSQL_Select

@@ -77,7 +77,7 @@ Partial Public Class Form4
                 ' while this one runs. Both are restored below on success and on error.
                 Cursor = Cursors.WaitCursor
                 Me.Enabled = False
-                Dim datensammler As New Class1.DatenSammler
+                Dim datensammler As New Datenzugriff.DatenSammler
                 datensammler.Datenbank = strHauptdatenbank
                 datensammler.Tabelle = strGlobalAbverkaufsTabelle
                 datensammler.AnzeigeObj = Nothing

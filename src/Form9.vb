@@ -646,7 +646,7 @@ Public Class Form9
 
         StatusBar1.Text = strGlobalText(8, 72)
 
-        Dim DatSamm1 As New Class1.DatenSammler
+        Dim DatSamm1 As New Datenzugriff.DatenSammler
 
         With DatSamm1
             .Datenbank = strHauptdatenbank

@@ -15,7 +15,7 @@ Public Class FormKassenbuch
     End Sub
 
     Private Sub FormKassenbuch_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim DSammler As New Class1.DatenSammler
+        Dim DSammler As New Datenzugriff.DatenSammler
         DSammler.Datenbank = strHauptdatenbank
         DSammler.Tabelle = "Kassenbuecher"
         DSammler.SQLVerbindung = "select * from Kassenbuecher"

@@ -470,9 +470,9 @@ Public Class FormN1
         End If
         Me.StatusBar1.Text = strGlobalText(9, 71)
 
-        Dim oDatenHolen As Class1.DatenSammler
+        Dim oDatenHolen As Datenzugriff.DatenSammler
 
-        oDatenHolen = New Class1.DatenSammler
+        oDatenHolen = New Datenzugriff.DatenSammler
         With oDatenHolen
             .Datenbank = strHauptdatenbank
             .Tabelle = "Bestandsdaten"

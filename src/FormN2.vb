@@ -495,7 +495,7 @@ Public Class FormN2
         If G_DOEVENTS_AKTIV Then System.Windows.Forms.Application.DoEvents()
         StatusBar1.Text = strGlobalText(10, 71)
 
-        Dim DBFnct As New Class1.DatenSammler
+        Dim DBFnct As New Datenzugriff.DatenSammler
 
         DBFnct.Datenbank = strHauptdatenbank
         DBFnct.Tabelle = "WEWA"

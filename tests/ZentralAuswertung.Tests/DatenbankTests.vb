@@ -45,7 +45,7 @@ Public Class DatenbankTests
     Public Sub DatenSammler_fuellt_Grid_und_aendert()
         Abverkauf()
         Dim grid As New DataGrid
-        Dim ds As New Class1.DatenSammler With {.Datenbank = strHauptdatenbank, .Tabelle = "Abverk", .AnzeigeObj = grid, .Anzahlberechnen = True,
+        Dim ds As New Datenzugriff.DatenSammler With {.Datenbank = strHauptdatenbank, .Tabelle = "Abverk", .AnzeigeObj = grid, .Anzahlberechnen = True,
             .SQLVerbindung = "SELECT * FROM Abverk WHERE ucase(filiale) = '10' and not isnull(Kasse)"}
         ds.Verbinden()
         Assert.Equal(2, ds.AnzahlDS)

@@ -1,6 +1,6 @@
 Option Compare Text
 
-Public Class Class1
+Public Class Datenzugriff
 
     Class DatenSammler
         Public strAktDB As String
