@@ -223,7 +223,7 @@ ENDSUB:
         wParam = 0
         TastenCode = 0
         lParam = TastenCode
-        MsgBox(SendMessage(New IntPtr(hwndMsg), CInt(wMsg), New IntPtr(wParam), lParam))
+        MsgBox(SendMessage(New IntPtr(hwndMsg), wMsg, New IntPtr(wParam), lParam))
     End Sub
 
     Private Function SqlWert(ByVal wert As String, ByVal strZZeichen As String) As String
