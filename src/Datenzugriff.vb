@@ -89,7 +89,7 @@ Public Class Datenzugriff
                 Dim strConn1 As String
                 strConn1 = "Provider=SQLOLEDB.1;Integrated Security=SSPI;Persist Security Info=False;Initial Catalog=SQLZAM;Data Source=dbserver.example\VSdotNET"
                 strConn = strSQLConnGlb
-                strConn = "Data source= (local); Initial Catalog= " & strHauptdatenbank & ";Integrated Security=SSPI"
+                strConn = "Data source= " & If(Len(Trim(strHauptServer)) > 0, strHauptServer, "(local)") & "; Initial Catalog= " & strHauptDatabase & ";Integrated Security=SSPI"
                 SQL_objConn = New System.Data.SqlClient.SqlConnection(strConn)
                 SQL_objConn.Open()
                 SQL_objCmd = New System.Data.SqlClient.SqlCommand(strSQLConnection, SQL_objConn)
@@ -133,6 +133,7 @@ Public Class Datenzugriff
             Catch objUeberlauf As Exception
                 MsgBox(objUeberlauf.Message)
                 bDatFehler = True
+                Trennen()
                 Return False
             End Try
 
@@ -143,7 +144,11 @@ Public Class Datenzugriff
                     UCase(Left(strSQLConnection, 6)) = "UPDATE" Or _
                     UCase(Left(strSQLConnection, 6)) = "INSERT" Then
 
-                    iAnzahl = objCmd.ExecuteNonQuery
+                    If MSDE = True Then
+                        iAnzahl = SQL_objCmd.ExecuteNonQuery
+                    Else
+                        iAnzahl = objCmd.ExecuteNonQuery
+                    End If
 
                     If bAnzahl = False Then
                         iAnzahl = 0
@@ -169,29 +174,31 @@ Public Class Datenzugriff
                 MsgBox(objUeberlauf.Message)
                 bDatFehler = True
                 Return False
+            Finally
+                ' The data stay in objDSet; Update opens the connection again when it needs it.
+                Trennen()
             End Try
 
-
+            Return True
         End Function
 
         Function Loeschen() As Boolean
             Dim i As Long
 
             Try
-                ' Counting down keeps the remaining indexes valid while AcceptChanges removes each
-                ' deleted row from the collection.
+                ' The rows stay in the collection, marked deleted, until Update has removed them
+                ' from the database.
                 For i = objTabelle.Rows.Count - 1 To 0 Step -1
                     objTabelle.Rows(i).Delete()
-                    objTabelle.Rows(i).AcceptChanges()
                 Next i
 
-                objTabelle.AcceptChanges()
-                objDSet.AcceptChanges()
                 If MSDE = True Then
                     SQL_objDAdapter.Update(objDSet, strAktTabelle)
                 Else
                     objDAdapter.Update(objDSet, strAktTabelle)
                 End If
+                objTabelle.AcceptChanges()
+                objDSet.AcceptChanges()
             Catch objUeberlauf As Exception
                 MsgBox(objUeberlauf.Message)
             End Try
@@ -201,14 +208,14 @@ Public Class Datenzugriff
             Try
                 objTabelle.BeginLoadData()
                 objTabelle.BeginInit()
-                ' With True the row is stored as unchanged. Because of AddWithKey, a row whose
-                ' primary key already exists is overwritten instead of added.
-                objTabelle.LoadDataRow(strFeld, True)
+                ' With False the row stays pending for AdapUpdate. Because of AddWithKey, a row
+                ' whose primary key already exists is changed instead of added.
+                objTabelle.LoadDataRow(strFeld, False)
                 objTabelle.EndLoadData()
+                objTabelle.EndInit()
             Catch objUeberlauf As Exception
                 MsgBox(objUeberlauf.Message)
             End Try
-            objTabelle.AcceptChanges()
 
         End Function
 
@@ -227,7 +234,8 @@ Public Class Datenzugriff
         End Function
 
         Function Trennen() As Boolean
-
+            If Not objConn Is Nothing Then objConn.Close()
+            If Not SQL_objConn Is Nothing Then SQL_objConn.Close()
         End Function
 
     End Class

@@ -47,7 +47,7 @@ Public Class DatenbankTests
         Dim grid As New DataGrid
         Dim ds As New Datenzugriff.DatenSammler With {.Datenbank = strHauptdatenbank, .Tabelle = "Abverk", .AnzeigeObj = grid, .Anzahlberechnen = True,
             .SQLVerbindung = "SELECT * FROM Abverk WHERE ucase(filiale) = '10' and not isnull(Kasse)"}
-        ds.Verbinden()
+        Assert.True(ds.Verbinden())
         Assert.Equal(2, ds.AnzahlDS)
         Assert.Equal("Abverk", grid.DataMember)
         For Each befehl In {"UPDATE Abverk SET Menge = 9 WHERE Datum = #03/06/2016#", "DELETE FROM Abverk WHERE Kasse = 1"}
@@ -57,6 +57,15 @@ Public Class DatenbankTests
         Next
         Dim rest = Sql("SELECT BonNr, Menge FROM Abverk").Rows.Cast(Of DataRow).Single()
         Assert.Equal({"10-2_1", "9"}, rest.ItemArray.Select(Function(x) CStr(x)))
+        ' Eine neue Zeile und das Löschen der geladenen Zeilen kommen in der Datenbank an.
+        ds.SQLVerbindung = "SELECT BonNr, Filiale FROM Abverk"
+        ds.Verbinden()
+        ds.NeueZeile({"30-1_1", "30"})
+        ds.AdapUpdate()
+        Assert.Equal(2, Sql("SELECT * FROM Abverk").Rows.Count)
+        ds.Verbinden()
+        ds.Loeschen()
+        Assert.Equal(0, Sql("SELECT * FROM Abverk").Rows.Count)
         Assert.Empty(Meldungen)
     End Sub
 
