@@ -595,7 +595,7 @@ Module Drucken_Grafik
         ' still fills AKTUELLEGRIDBESUCHERSUMME and BS_JAHRDETAILSSUMMEN.
         Dim bLuLDrucken As Boolean
         ' Zur schnelleren Tests ausklammerbar:
-        bLuLDrucken = False
+        bLuLDrucken = True
 
         If G_bAUTOMATISCHERTIMERDURCHLAUF Or bJahressummen_ausgewaehlt Then
             If bLuLaufrufen = False Then
@@ -2119,7 +2119,7 @@ Module Drucken_Grafik
 
         LuLDruckenTOP50 = True
         ' Zur schnelleren Tests ausklammerbar:
-        bLuLDrucken = False
+        bLuLDrucken = True
 
         bMitDruckdialog = True
         If G_bAUTOMATISCHERTIMERDURCHLAUF Then

@@ -130,8 +130,12 @@ Namespace combit.ListLabel16
             Return 0
         End Function
 
+        ' A field defined again keeps its place and takes the new contents (each record redefines
+        ' the fields declared before the print job).
         Public Function LlDefineFieldExt(name As Object, contents As Object, typ As LlFieldType) As Integer
-            mFelder.Add(New KeyValuePair(Of String, String)(Convert.ToString(name), Convert.ToString(contents)))
+            Dim feld As New KeyValuePair(Of String, String)(Convert.ToString(name), Convert.ToString(contents))
+            Dim i As Integer = mFelder.FindIndex(Function(f) f.Key = feld.Key)
+            If i >= 0 Then mFelder(i) = feld Else mFelder.Add(feld)
             Return 0
         End Function
 

@@ -166,7 +166,12 @@ Public Class Form1Tests
         Assert.Equal("4711", Drucken_Grafik.Grid_fuer_LuL(1, 0))
         Assert.Equal(10.0, CDbl(Drucken_Grafik.Grid_fuer_LuL(1, 1)))
         Assert.True(bManueller_BS_Klick)
-        Assert.StartsWith("Umsetzungstabelle", Assert.Single(Meldungen))
+        ' Top 50, Besucherstatistik und Grafikdruck drucken in die Vorschau; der Besucherstatistik fehlt die Umsetzungstabelle.
+        Assert.Equal(4, Meldungen.Count)
+        Assert.EndsWith("Top50.lst", Meldungen(0))
+        Assert.StartsWith("Umsetzungstabelle", Meldungen(1))
+        Assert.EndsWith("Besucherstatistik.lst", Meldungen(2))
+        Assert.EndsWith("Auswertung.lst", Meldungen(3))
         Schliessen()
     End Sub
 
