@@ -84,9 +84,7 @@ Partial Module DatenTools
         lFehler = 0
         lSatz = 0
         ' Starts at -1 so that for "C" the first non-empty line counts up to 0 and is treated as
-        ' the header, and later lines reach 1 and above. Both catch blocks write to the error and
-        ' rest files only while this counter is above 0, so a failing "C" header is not logged
-        ' there.
+        ' the header, and later lines reach 1 and above.
         lErstmalsSchreiben = -1
         bRestGeschrieben = False
         strEingabe = objLesen.ReadLine
@@ -392,8 +390,18 @@ Partial Module DatenTools
                     End If
                 Catch objFehler As Exception
                     ' The line is counted in lSatz and copied unchanged to the rest file. The
-                    ' error file gets field 3, the message and Err.Number.
-                    If lErstmalsSchreiben > 0 Then
+                    ' error file gets field 3, the message and Err.Number. The entries of a
+                    ' cash book need its header, so a failing header (counter 0) ends the reading
+                    ' and the header and all lines after it go to the rest file unread.
+                    If Was = "C" And lErstmalsSchreiben = 0 Then
+                        objSchreibenDat.WriteLine(Allgemeines.HoleEintrag(strEingabe, 3, strImportTrennzeichen) & ": " & objFehler.Message & " (" & Err.Number & ")")
+                        objSchreibenRest.WriteLine(strEingabe)
+                        objSchreibenRest.Write(objLesen.ReadToEnd())
+                        lSatz += 1
+                        Exit Do
+                    End If
+                    ' A summary line ("D") may fail before it sets the counter.
+                    If lErstmalsSchreiben > 0 Or Was = "D" Then
                         bHinzufuegen = False
                         objSchreibenDat.WriteLine(Allgemeines.HoleEintrag(strEingabe, 3, strImportTrennzeichen) & ": " & objFehler.Message & " (" & Err.Number & ")")
                         ' For "C" the saved header goes to the rest file once, ahead of the first
